@@ -263,7 +263,7 @@ Public Class UnTouchCardType
             ' Encoding.Default is the machine's ANSI code page, so text written under one code
             ' page can decode differently under another.
             strValue = System.Text.Encoding.Default.GetString(CardNo)
-            Return strValue.Trim
+            Return strValue.TrimEnd(ChrW(0)).Trim
         End If
     End Function
 
