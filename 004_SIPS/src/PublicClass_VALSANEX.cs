@@ -5,6 +5,7 @@ using System.Text;
 using System.Windows.Forms;
 using System.Collections.Generic;
 using DBUtility;
+using SuperDrive.Common;
 
 namespace SIPS
 {

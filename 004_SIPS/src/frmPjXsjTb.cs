@@ -2,6 +2,7 @@ using System;
 using System.Linq;
 using System.Windows.Forms;
 using DBUtility;
+using SuperDrive.Common;
 using System.Data;
 using System.Data.Odbc;
 using System.Globalization;

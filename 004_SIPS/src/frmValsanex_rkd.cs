@@ -7,6 +7,7 @@ using System.Globalization;
 using System.Text;
 using System.Windows.Forms;
 using DBUtility;
+using SuperDrive.Common;
 
 namespace SIPS
 {
