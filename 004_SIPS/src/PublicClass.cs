@@ -257,7 +257,7 @@ namespace SIPS
                     // restarts at "<yyMMdd>0001".
                     if (ds.Tables[0].Rows[0]["fmaxdjh"].ToString().Substring(0, 6) == sDate.Substring(2, 6))
                     {
-                        sXlh = (System.Convert.ToInt32(ds.Tables[0].Rows[0]["fmaxdjh"].ToString().Trim()) + 1).ToString().Trim();
+                        sXlh = (System.Convert.ToInt64(ds.Tables[0].Rows[0]["fmaxdjh"].ToString().Trim()) + 1).ToString().Trim();
                     }
                     else
                     {
