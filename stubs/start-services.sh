@@ -10,6 +10,7 @@ SIPS_SHOP_DB=${SIPS_SHOP_DB:-sips}             # shop database (SQL Server side)
 SIPS_DMS_DB=${SIPS_DMS_DB:-infodms}            # DMS database (ODBC side)
 PG_SUPER_PASSWORD=${PG_SUPER_PASSWORD:-postgres}
 SIPS_LINKED_SCHEMA=${SIPS_LINKED_SCHEMA:-bimp_070011}  # shop-database schema standing in for ClassHelper.test's linked database
+SIPS_DMS_PORT=${SIPS_DMS_PORT:-50000}          # DB2's port, preset by frmRegisterDB2: forwarded to PostgreSQL
 
 sips_start_services() {
     local root ver pgport dll
@@ -30,6 +31,8 @@ sips_start_services() {
     done
 
     bash "$root/stubs/dms/register-odbc.sh" || return 1
+    (exec 3<>/dev/tcp/127.0.0.1/"$SIPS_DMS_PORT") 2>/dev/null ||
+        { nohup socat TCP-LISTEN:"$SIPS_DMS_PORT",bind=127.0.0.1,fork,reuseaddr TCP:127.0.0.1:"$pgport" >/dev/null 2>&1 & }
     [ "$(sips_pg_tables "$SIPS_DMS_DB")" != 0 ] ||
         psql -X -q -v ON_ERROR_STOP=1 -d "$SIPS_DMS_DB" -f "$root/stubs/dms/schema.sql" || return 1
 
