@@ -258,7 +258,7 @@ namespace SIPS
                 strSql.Append("a.VIN as fdph,a.ENGINE_NO as ffdjh,a.MODEL_CODE as fcllx,a.LICENSE as fpzh,a.TOTAL_MILEAGE as fgls,a.DELIVERER,\r\n");
                 strSql.Append("a.DELIVERER_PHONE,a.DELIVERER_MOBILE,b.STATUS_DESC as COMPLETE_TAG,f.CONTACTOR_NAME as flxr,f.mobile as flxdh,\r\n");
                 strSql.Append("a.COMPLETE_TIME as fjgrq,a.LABOUR_PRICE as fxlgsdj,a.LABOUR_AMOUNT as fgsf,a.REPAIR_PART_AMOUNT as fwxflje,a.SALES_PART_AMOUNT as fxse,a.REPAIR_AMOUNT as fzje,a.MEMBER_NO,a.RO_TROUBLE_DESC as fgzms, \r\n");            
-                strSql.Append("a.CHECK_RESULT as fjcjg,a.PRE_JUDGE as fsxzz,a.CHECK_CODE as fsbcode,d.STATUS_DESC as fsbcodepz,e.STATUS_DESC as fwtszt,f.DESCI as fcxmc ,f.OWNER_SPELL as fpydm,f.CONTACTOR_ADDRESS as flxdz,\r\n");
+                strSql.Append("a.CHECK_RESULT as fjcjg,a.PRE_JUDGE as fsxzz,a.CHECK_CODE as fsbcode,d.STATUS_DESC as fsbcodepz,e.STATUS_DESC as fwtszt,g.DESCI as fcxmc ,f.OWNER_SPELL as fpydm,f.CONTACTOR_ADDRESS as flxdz,\r\n");
                 strSql.Append("h.SALES_DATE as flzrq,h.LICENSE_DATE as fgcrq,h.FOUND_DATE as fjlrq,case when h.BUSINESS_KIND='22011003' then '家庭用车' else '公务用车' end as fclyt,\r\n");
                 strSql.Append("case when h.BUSINESS_KIND='22011003' then '私家车' else '公务车' end as fclxz,a.LABOUR_PRICE as fxlgsdj,'F' as fexistflag \r\n");
                 strSql.Append(" FROM TT_REPAIR_ORDER a \r\n");
@@ -268,7 +268,7 @@ namespace SIPS
                 strSql.Append("left join TM_EMPLOYEE c on c.EMPLOYEE_NO=a.SERVICE_ADVISOR  \r\n");
                 strSql.Append("left join TM_SYSTEM_STATUS d on d.STATUS_CODE=a.VOUCHER_TYPE  \r\n");
                 strSql.Append("left join TM_SYSTEM_STATUS e on e.STATUS_CODE=a.RO_STATUS  \r\n");
-                strSql.Append("left join CM503 f on f.MODEL=a.MODEL_CODE  \r\n");
+                strSql.Append("left join CM503 g on g.MODEL=a.MODEL_CODE  \r\n");
                 strSql.Append("where 1=1 and a.MAKE_UNABLE_REASON is null \r\n" + strwhere);
                 
                 DataSet ds=OdbcHelper.Query(strSql.ToString(),0);
