@@ -99,10 +99,10 @@ namespace SIPS
                     return;
                 }
                 this.txtdjr.Text = tmpdataset.Tables[0].Rows[0]["fdjr"].ToString().Trim();
-                this.txtdjrq.Text = tmpdataset.Tables[0].Rows[0]["fdjrq"].ToString().Trim();
+                this.txtdjrq.Value = Convert.ToDateTime(tmpdataset.Tables[0].Rows[0]["fdjrq"]);
                 this.txtpzh.Text = tmpdataset.Tables[0].Rows[0]["fpzh"].ToString().Trim();
                 this.txtVin.Text = tmpdataset.Tables[0].Rows[0]["fdph"].ToString().Trim();
-                this.dtpCcrq.Text = tmpdataset.Tables[0].Rows[0]["fccrq"].ToString().Trim();
+                this.dtpCcrq.Value = Convert.ToDateTime(tmpdataset.Tables[0].Rows[0]["fccrq"]);
                 this.txtFdjhxh.Text = tmpdataset.Tables[0].Rows[0]["ffdjh"].ToString().Trim();
                 this.txtBsxh.Text = tmpdataset.Tables[0].Rows[0]["fbsxh"].ToString().Trim();
                 this.cmbgdms.Text = tmpdataset.Tables[0].Rows[0]["fgdms"].ToString().Trim();
@@ -470,12 +470,12 @@ namespace SIPS
             this.txtpjmc.Text = detailGrid.Rows[e.RowIndex].Cells["colpjmc2"].Value.ToString().Trim();
             this.cmbjldw.Text = detailGrid.Rows[e.RowIndex].Cells["coldw2"].Value.ToString().Trim();
             this.txtbhsl.Text = detailGrid.Rows[e.RowIndex].Cells["colbhsl2"].Value == null ? "0.00" : detailGrid.Rows[e.RowIndex].Cells["colbhsl2"].Value.ToString().Trim();
-            this.dtpyjdhrq.Text = detailGrid.Rows[e.RowIndex].Cells["colyjdhrq2"].Value.ToString().Trim();
+            this.dtpyjdhrq.Value = Convert.ToDateTime(detailGrid.Rows[e.RowIndex].Cells["colyjdhrq2"].Value);
             this.cmbbhzt.Text = detailGrid.Rows[e.RowIndex].Cells["colbhzt2"].Value.ToString().Trim();
             this.txtsl.Text = detailGrid.Rows[e.RowIndex].Cells["coldhsl2"].Value == null ? "0.00" : detailGrid.Rows[e.RowIndex].Cells["coldhsl2"].Value.ToString().Trim();
-            this.dtprq.Text = detailGrid.Rows[e.RowIndex].Cells["coldhrq2"].Value.ToString().Trim();
+            this.dtprq.Value = Convert.ToDateTime(detailGrid.Rows[e.RowIndex].Cells["coldhrq2"].Value);
             this.txtjfsl.Text = detailGrid.Rows[e.RowIndex].Cells["coljfsl2"].Value == null ? "0.00" : detailGrid.Rows[e.RowIndex].Cells["coljfsl2"].Value.ToString().Trim();
-            this.dtpjfrq.Text = detailGrid.Rows[e.RowIndex].Cells["coljfrq2"].Value.ToString().Trim();
+            this.dtpjfrq.Value = Convert.ToDateTime(detailGrid.Rows[e.RowIndex].Cells["coljfrq2"].Value);
             this.txtPjpp.Text = detailGrid.Rows[e.RowIndex].Cells["colpjpp2"].Value.ToString().Trim();
             this.txtzbqx.Text = detailGrid.Rows[e.RowIndex].Cells["colzbqx2"].Value.ToString().Trim();
             this.txtjg.Text = detailGrid.Rows[e.RowIndex].Cells["coljg2"].Value.ToString().Trim();

@@ -758,7 +758,7 @@ namespace SIPS
             txtWts_SD.Text = "";
 
             // A 1900-01-01 placeholder marks "no order selected" in the date picker.
-            dtpPrint.Text = "1900-01-01";
+            dtpPrint.Value = new DateTime(1900, 1, 1);
 
             grdwxfl.DataSource = null;
             grdXlgw.DataSource = null;
@@ -807,7 +807,7 @@ namespace SIPS
                     txtkhmc.Text = dtWts.Rows[0]["fkhmc"].ToString().Trim();
                     txtfwgw.Text = dtWts.Rows[0]["fywjd"].ToString().Trim();
                     txtdph.Text = dtWts.Rows[0]["fdph"].ToString().Trim();
-                    dtpPrint.Text = dtWts.Rows[0]["fxlrq"].ToString().Trim();
+                    dtpPrint.Value = Convert.ToDateTime(dtWts.Rows[0]["fxlrq"]);
                 }
 
                 //获取修理工位、厂商发料
