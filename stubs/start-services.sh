@@ -54,7 +54,7 @@ sips_start_services() {
         sips_listening || { echo "start-services: stand-in did not start, see ${TMPDIR:-/tmp}/SqlServerStub.log" >&2; return 1; }
     fi
 
-    case ":$LD_LIBRARY_PATH:" in *":$root/stubs/devices/lib:"*) ;;
+    case ":${LD_LIBRARY_PATH:-}:" in *":$root/stubs/devices/lib:"*) ;;
         *) export LD_LIBRARY_PATH=$root/stubs/devices/lib${LD_LIBRARY_PATH:+:$LD_LIBRARY_PATH} ;; esac
     export MONO_IOMAP=all
 }
