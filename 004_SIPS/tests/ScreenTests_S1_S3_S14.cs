@@ -250,16 +250,13 @@ namespace SIPS.Tests
         }
 
         /// <summary>
-        /// The login box (port, user, password) is hidden on the form and preset to DB2's port
-        /// 50000; the DMS stand-in answers on PostgreSQL's port, so the test sets it.
+        /// The login box (port, user, password) is hidden on the form and keeps its preset, DB2's
+        /// port 50000, which start-services.sh forwards to the DMS stand-in.
         /// </summary>
         private static void Fill(Form f, string server, string database)
         {
             FormDriver.Field<ComboBox>(f, "cmbServer").Text = server;
             FormDriver.Field<ComboBox>(f, "cmbDataBase").Text = database;
-            FormDriver.Field<TextBox>(f, "txtPort").Text = "5432";
-            FormDriver.Field<TextBox>(f, "TxtUsername").Text = SipsDb.User;
-            FormDriver.Field<TextBox>(f, "TxtPassword").Text = SipsDb.Password;
         }
 
         [Fact]
@@ -287,7 +284,7 @@ namespace SIPS.Tests
                 d.Run(() => new ClassHelper().ShowPjXsjTb(SipsDb.Server, SipsDb.User, SipsDb.Password, SipsDb.Database, "admin"));
                 Assert.Empty(d.Messages);
             }
-            Assert.Equal(SipsDb.DmsConnectionString, DESEncrypt.Decrypt(File.ReadAllText(Path.Combine(_dir, "DMSConfig.txt"))));
+            Assert.Equal("Driver={IBM DB2 ODBC DRIVER};Database=infodms;hostname=127.0.0.1;port=50000;protocol=TCPIP; uid=infodms; pwd=<password>", DESEncrypt.Decrypt(File.ReadAllText(Path.Combine(_dir, "DMSConfig.txt"))));
             Assert.Equal("DMS服务器IP 127.0.0.1|DMS数据库名称 infodms",
                 Db.Rows("select fcsmc,fcsvalue from tb_ywcs where fcstype='DMS' order by fcsmc desc"));
         }
