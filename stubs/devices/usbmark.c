@@ -4,7 +4,7 @@
  * asked to rate; none pressed (unset) gives 0. */
 #include <stdlib.h>
 
-static int open_box, star_shown, asked;
+static int open_box, asked;
 
 int initmark(void)
 {
@@ -24,9 +24,7 @@ int mark_greeting(void) { return open_box; }
 
 int mark_setstar(int star)
 {
-    if (!open_box) return 0;
-    star_shown = star;
-    return 1;
+    return open_box;
 }
 
 int mark_marking(void)

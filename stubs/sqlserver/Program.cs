@@ -308,9 +308,7 @@ class TdsSession
             else
             {
                 kinds[i] = typeof(string);
-                bool plp = rows.Any(row => row[i] != null && Convert.ToString(row[i], CultureInfo.InvariantCulture).Length > 4000);
-                t.B(0xE7); t.W.Write((ushort)(plp ? 0xFFFF : 8000)); t.W.Write(Collation);
-                if (plp) kinds[i] = typeof(char[]);
+                t.B(0xE7); t.W.Write((ushort)8000); t.W.Write(Collation);
             }
             string name = r.GetName(i);
             t.BVar(name == "?column?" ? "" : names.TryGetValue(name, out var spelt) ? spelt : name);
@@ -333,14 +331,6 @@ class TdsSession
             if (v == null) { w.Write((ushort)0xFFFF); return; }
             var b = v as byte[] ?? Encoding.Unicode.GetBytes(Convert.ToString(v, CultureInfo.InvariantCulture));
             w.Write((ushort)b.Length); w.Write(b);
-        }
-        else if (kind == typeof(char[]))
-        {
-            if (v == null) { w.Write(ulong.MaxValue); return; }
-            var b = Encoding.Unicode.GetBytes(Convert.ToString(v, CultureInfo.InvariantCulture));
-            w.Write((ulong)b.Length);
-            if (b.Length > 0) { w.Write(b.Length); w.Write(b); }
-            w.Write(0);
         }
         else if (v == null) t.B(0);
         else if (kind == typeof(decimal))
@@ -403,38 +393,27 @@ class TdsSession
     {
         null => "NULL",
         string s => "'" + s.Replace("'", "''") + "'",
-        bool b => b ? "true" : "false",
         DateTime d => "cast('" + d.ToString("yyyy-MM-dd HH:mm:ss.fffffff", CultureInfo.InvariantCulture) + "' as timestamp)",
-        byte[] b => "'\\x" + Convert.ToHexString(b) + "'::bytea",
-        Guid g => "'" + g + "'",
         IFormattable f => f.ToString(null, CultureInfo.InvariantCulture),
         _ => throw new NotSupportedException(v.GetType().Name)
     };
 
+    /// <summary>The parameter types SqlClient sends for this project's values: int (intn), decimal
+    /// (decimaln, or numericn from Mono's SqlClient), DateTime (datetime) and string or null (nvarchar).</summary>
     static object ReadParam(byte[] m, ref int p)
     {
         int type = m[p++];
         switch (type)
         {
-            case 0x26: case 0x68: case 0x6D: case 0x6E: case 0x6F: case 0x24: case 0x28:
+            case 0x26: case 0x6F:
             {
-                if (type != 0x28) p++;
-                int n = m[p++];
-                int at = p;
-                p += n;
+                int n = m[p + 1];
+                int at = p + 2;
+                p = at + n;
                 if (n == 0) return null;
-                switch (type)
-                {
-                    case 0x26: return n == 1 ? m[at] : n == 2 ? BitConverter.ToInt16(m, at) : n == 4 ? BitConverter.ToInt32(m, at) : (object)BitConverter.ToInt64(m, at);
-                    case 0x68: return m[at] != 0;
-                    case 0x6D: return n == 4 ? BitConverter.ToSingle(m, at) : (object)BitConverter.ToDouble(m, at);
-                    case 0x6E: return (n == 4 ? BitConverter.ToInt32(m, at) : (long)BitConverter.ToInt32(m, at) << 32 | BitConverter.ToUInt32(m, at + 4)) / 10000m;
-                    case 0x24: return new Guid(m.AsSpan(at, 16));
-                    case 0x28: return new DateTime(1, 1, 1).AddDays(m[at] | m[at + 1] << 8 | m[at + 2] << 16);
-                    default:
-                        return n == 4 ? new DateTime(1900, 1, 1).AddDays(BitConverter.ToUInt16(m, at)).AddMinutes(BitConverter.ToUInt16(m, at + 2))
-                            : new DateTime(1900, 1, 1).AddDays(BitConverter.ToInt32(m, at)).AddTicks((long)Math.Round(BitConverter.ToUInt32(m, at + 4) * (TimeSpan.TicksPerSecond / 300.0)));
-                }
+                if (type == 0x6F)
+                    return new DateTime(1900, 1, 1).AddDays(BitConverter.ToInt32(m, at)).AddTicks((long)Math.Round(BitConverter.ToUInt32(m, at + 4) * (TimeSpan.TicksPerSecond / 300.0)));
+                return n == 1 ? m[at] : n == 2 ? BitConverter.ToInt16(m, at) : n == 4 ? BitConverter.ToInt32(m, at) : (object)BitConverter.ToInt64(m, at);
             }
             case 0x6A: case 0x6C:
             {
@@ -449,59 +428,20 @@ class TdsSession
                 var d = decimal.Parse(digits.Insert(digits.Length - scale, "."), CultureInfo.InvariantCulture);
                 return m[at] == 1 ? d : -d;
             }
-            case 0x2A:
+            case 0xE7:
             {
-                int scale = m[p++];
-                int n = m[p++];
-                int at = p;
+                p += 2 + 5;
+                int n = BitConverter.ToUInt16(m, p);
+                p += 2;
+                if (n == 0xFFFF) return null;
                 p += n;
-                if (n == 0) return null;
-                long time = 0;
-                for (int k = n - 4; k >= 0; k--) time = time << 8 | m[at + k];
-                return new DateTime(1, 1, 1).AddDays(m[at + n - 3] | m[at + n - 2] << 8 | m[at + n - 1] << 16).AddTicks(time * (long)Math.Pow(10, 7 - scale));
-            }
-            case 0xE7: case 0xA7: case 0xEF: case 0xAF: case 0xA5: case 0xAD:
-            {
-                bool text = type != 0xA5 && type != 0xAD, unicode = type == 0xE7 || type == 0xEF;
-                int max = BitConverter.ToUInt16(m, p);
-                p += 2 + (text ? 5 : 0);
-                var body = new MemoryStream();
-                if (max == 0xFFFF)
-                {
-                    if (BitConverter.ToUInt64(m, p) == ulong.MaxValue) { p += 8; return null; }
-                    for (p += 8; ;)
-                    {
-                        int n = BitConverter.ToInt32(m, p);
-                        p += 4;
-                        if (n == 0) break;
-                        body.Write(m, p, n);
-                        p += n;
-                    }
-                }
-                else
-                {
-                    int n = BitConverter.ToUInt16(m, p);
-                    p += 2;
-                    if (n == 0xFFFF) return null;
-                    body.Write(m, p, n);
-                    p += n;
-                }
-                return !text ? body.ToArray() : unicode ? Encoding.Unicode.GetString(body.ToArray()) : (object)Encoding.Latin1.GetString(body.ToArray());
-            }
-            case 0x63: case 0x23:
-            {
-                p += 4 + 5;
-                int n = BitConverter.ToInt32(m, p);
-                p += 4;
-                if (n < 0) return null;
-                p += n;
-                return type == 0x63 ? Encoding.Unicode.GetString(m, p - n, n) : Encoding.Latin1.GetString(m, p - n, n);
+                return Encoding.Unicode.GetString(m, p - n, n);
             }
             default: throw new NotSupportedException("RPC parameter type 0x" + type.ToString("X2"));
         }
     }
 
-    /// <summary>Transaction manager requests: begin, commit, rollback, save.</summary>
+    /// <summary>Transaction manager requests: begin, commit, rollback.</summary>
     Tokens TransactionRequest(byte[] m)
     {
         int p = BitConverter.ToInt32(m, 0);
@@ -517,18 +457,12 @@ class TdsSession
                     : m[p] == 4 ? System.Data.IsolationLevel.Serializable : System.Data.IsolationLevel.ReadCommitted);
                 t.Env(8, BitConverter.GetBytes(++txId), new byte[0]);
             }
-            else if (request == 7 || request == 8 || request == 9)
+            else if (request == 7 || request == 8)
             {
-                string name = Encoding.Unicode.GetString(m, p + 1, m[p] * 2);
                 if (tx == null) throw new InvalidOperationException("The " + (request == 7 ? "COMMIT" : "ROLLBACK") + " TRANSACTION request has no corresponding BEGIN TRANSACTION.");
-                if (request == 9) tx.Save(name);
-                else if (request == 8 && name != "") tx.Rollback(name);
-                else
-                {
-                    if (request == 7) tx.Commit(); else tx.Rollback();
-                    tx = null;
-                    t.Env(request == 7 ? 9 : 10, new byte[0], descriptor);
-                }
+                if (request == 7) tx.Commit(); else tx.Rollback();
+                tx = null;
+                t.Env(request == 7 ? 9 : 10, new byte[0], descriptor);
             }
             else throw new NotSupportedException("transaction manager request " + request);
             t.Done(0xFD, 0, 0, 0);
