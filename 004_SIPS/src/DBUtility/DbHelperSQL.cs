@@ -65,11 +65,11 @@ namespace DBUtility
         /// <summary>
         /// 同 subExcuteSQL,返回影响行数,出错返回 -1。
         /// </summary>
-        public static int ExcuteSQL(string SQLString, params SqlParameter[] cmdParms)
+        public static int ExcuteSQL(string SQLString)
         {
             try
             {
-                using (SqlCommand cmd = NewCommand(SQLString, conn, tran, cmdParms))
+                using (SqlCommand cmd = NewCommand(SQLString, conn, tran, null))
                 {
                     return cmd.ExecuteNonQuery();
                 }
@@ -151,12 +151,12 @@ namespace DBUtility
         /// <summary>
         /// 返回第一行第一列;无记录、DBNull 或出错时返回 null。
         /// </summary>
-        public static object GetSingle(string SQLString, params SqlParameter[] cmdParms)
+        public static object GetSingle(string SQLString)
         {
             try
             {
                 using (SqlConnection connection = new SqlConnection(connectionString))
-                using (SqlCommand cmd = NewCommand(SQLString, connection, null, cmdParms))
+                using (SqlCommand cmd = NewCommand(SQLString, connection, null, null))
                 {
                     connection.Open();
                     object obj = cmd.ExecuteScalar();
@@ -170,9 +170,9 @@ namespace DBUtility
             }
         }
 
-        public static bool Exists(string SQLString, params SqlParameter[] cmdParms)
+        public static bool Exists(string SQLString)
         {
-            object obj = GetSingle(SQLString, cmdParms);
+            object obj = GetSingle(SQLString);
             return obj != null && Convert.ToDecimal(obj) > 0;
         }
 
