@@ -28,22 +28,15 @@ Public Class ClsMarkUsbTests
         Assert.Equal(1, _box.USBMARK_Marking())
     End Sub
 
-    <Fact>
-    Public Sub M3_ReadsTheRatingAsText()
-        Environment.SetEnvironmentVariable("USBMARK_KEY", "5")
-        _box.USBMARK_Init()
-        _box.USBMARK_Marking()
-        Assert.Equal("很满意", _box.USBMARK_MarkValue())
-    End Sub
-
     <Theory>
     <InlineData(0, "不予评价")>
     <InlineData(1, "很不满意")>
     <InlineData(2, "不满意")>
     <InlineData(3, "一般")>
     <InlineData(4, "满意")>
+    <InlineData(5, "很满意")>
     <InlineData(6, "不予评价")>
-    Public Sub EachKeyHasItsLabel(ByVal key As Integer, ByVal label As String)
+    Public Sub M3_EachKeyHasItsLabel(ByVal key As Integer, ByVal label As String)
         Environment.SetEnvironmentVariable("USBMARK_KEY", key.ToString)
         _box.USBMARK_Init()
         _box.USBMARK_Marking()

@@ -325,10 +325,10 @@ namespace SIPS.Tests
 
     internal static class Db
     {
-        /// <summary>The shop query's rows as "a b|c d", fields trimmed.</summary>
+        /// <summary>The shop query's rows as "a b|c d", fields trimmed, dates as yyyy-MM-dd.</summary>
         public static string Rows(string sql, params object[] ps)
         {
-            return string.Join("|", SipsDb.Shop(sql, ps).Rows.Cast<DataRow>().Select(r => string.Join(" ", r.ItemArray.Select(v => Convert.ToString(v, CultureInfo.InvariantCulture).Trim()))));
+            return string.Join("|", SipsDb.Shop(sql, ps).Rows.Cast<DataRow>().Select(r => string.Join(" ", r.ItemArray.Select(v => v is DateTime d ? d.ToString("yyyy-MM-dd") : Convert.ToString(v, CultureInfo.InvariantCulture).Trim()))));
         }
     }
 }

@@ -79,9 +79,9 @@ namespace SIPS.Tests
             string khh = DateTime.Now.Year + "0001";
             Assert.Equal(khh + " 张三 ZS 长沙路1号 李四 13900000000", Db.Rows("select fkhh,fkhmc,fpydm,fdz,flxr,fdh from tb_kh"));
             Assert.Equal("湘A12345 LSVAB12345 EN1 2020-03-01 M1 " + khh + " 家庭用车 0731-1 139 12000.00",
-                Db.Rows("select fpzh,fdph,ffdjh,convert(varchar(10),flzrq,120),fcllx,fkhh,fclyt,flxdh,fmobile,fgls from tb_cl"));
+                Db.Rows("select fpzh,fdph,ffdjh,flzrq,fcllx,fkhh,fclyt,flxdh,fmobile,fgls from tb_cl"));
             Assert.Equal("21240500001 王顾问 保养 " + Today + " " + khh + " 湘A12345 50.00 异响",
-                Db.Rows("select fwtsh,fywjd,fxllx,convert(varchar(10),fxlrq,120),fkhh,fpzh,fxlgsdj,fgzms from tb_wts"));
+                Db.Rows("select fwtsh,fywjd,fxllx,fxlrq,fkhh,fpzh,fxlgsdj,fgzms from tb_wts"));
             Assert.Equal("21240500001 GW012345 更换机油 2.00 S 1.50", Db.Rows("select fwtsh,fgwh,fxlnr,fxlgs,fsp,fpggs from tb_xlgw"));
             Assert.Equal("21240500001 01 P001 A-01-0 2.00 45.00 90.00 0 7", Db.Rows("select fdjh,fckdm,fpjdm,fcw,fsl,fdj,fje,flag,ITEM_ID from tb_ckmx"));
             Assert.Equal("20240500001 21240500001", Db.Rows("select frkdjh_dms,frkdjh from tb_rkdjh_valsanex"));
@@ -248,11 +248,11 @@ namespace SIPS.Tests
                     "当前记录已保存不能删除!", "配件代码【P003】已存在,是否更新!", "确认保存?", "保存成功" }, d.Messages);
             }
             Assert.Equal(bhdh + " 湘A12345 2020-03-01 自动 标致 408 张三 admin " + Today + " 急件",
-                Db.Rows("select fbhdh,fpzh,convert(varchar(10),fccrq,120),fgdms,fpp,fcxdl,fkhmc,fdjr,convert(varchar(10),fdjrq,120),fbzsm from tb_dhrb"));
+                Db.Rows("select fbhdh,fpzh,fccrq,fgdms,fpp,fcxdl,fkhmc,fdjr,fdjrq,fbzsm from tb_dhrb"));
             Assert.Equal("综合库房 王五 P001 机油 个 2.00 已要货  0.00 1900-01-01|" +
                 "采购部 王五 P002 滤芯 个 1.00 已要货 甲公司 0.00 1900-01-01|" +
                 "综合库房 王五 P003 火花塞 个 3.00 已到货  3.00 2024-05-21",
-                Db.Rows("select fbhbm,fbhr,fpjdm,fpjmc,fdw,fyhsl,fbhzt,fghs,fdhsl,convert(varchar(10),fdhsj,120) from tb_dhrb_mx where fbhdh=@p0 order by fpjdm", bhdh));
+                Db.Rows("select fbhbm,fbhr,fpjdm,fpjmc,fdw,fyhsl,fbhzt,fghs,fdhsl,fdhsj from tb_dhrb_mx where fbhdh=@p0 order by fpjdm", bhdh));
         }
 
         static void Open(FormDriver d, Action<ClassHelper> show)
@@ -365,8 +365,8 @@ namespace SIPS.Tests
                 Open(d, h => h.Show_Thgl(SipsDb.Server, SipsDb.User, SipsDb.Password, SipsDb.Database));
                 Assert.Equal(new[] { "交付数量必须大于0!", "确认提货?", "提货成功!" }, d.Messages);
             }
-            Assert.Equal("P001 已交付 2.00 2024-05-22 00:00:00|P002 已要货 0.00 1900-01-01 00:00:00",
-                Db.Rows("select fpjdm,fbhzt,fjfsl,convert(varchar(19),fjfsj,120) from tb_dhrb_mx where fbhdh='2405200001' order by fpjdm"));
+            Assert.Equal("P001 已交付 2.00 2024-05-22|P002 已要货 0.00 1900-01-01",
+                Db.Rows("select fpjdm,fbhzt,fjfsl,fjfsj from tb_dhrb_mx where fbhdh='2405200001' order by fpjdm"));
         }
     }
 }

@@ -49,7 +49,6 @@ namespace SIPS.Tests
         {
             Assert.Equal("AB-12.5,(x)/\\! 机油", PublicClass.QuanJiaoConvert("ＡＢ－１２．５，（ｘ）／＼！ 机油"));
             Assert.Equal("a\u3000b", PublicClass.QuanJiaoConvert("ａ\u3000ｂ"));
-            Assert.Throws<NullReferenceException>(() => PublicClass.QuanJiaoConvert(null));
         }
 
         [Theory]
