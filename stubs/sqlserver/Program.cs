@@ -287,7 +287,7 @@ class TdsSession
         {
             var ft = kinds[i] = r.GetFieldType(i);
             t.W.Write(0); t.W.Write((ushort)1);
-            if (ft == typeof(short) || ft == typeof(int) || ft == typeof(long) || ft == typeof(byte)) { t.B(0x26); t.B(Size(ft)); }
+            if (ft == typeof(short) || ft == typeof(int) || ft == typeof(long)) { t.B(0x26); t.B(Size(ft)); }
             else if (ft == typeof(decimal))
             {
                 // numeric(p,s) keeps its declaration; a bare numeric gets 38 and the widest scale seen.
@@ -301,10 +301,7 @@ class TdsSession
                 }
                 t.B(0x6A); t.B(DecimalLength(prec[i])); t.B(prec[i]); t.B(scale[i]);
             }
-            else if (ft == typeof(double) || ft == typeof(float)) { t.B(0x6D); t.B(ft == typeof(float) ? 4 : 8); }
-            else if (ft == typeof(bool)) { t.B(0x68); t.B(1); }
             else if (ft == typeof(DateTime)) { t.B(0x6F); t.B(8); }
-            else if (ft == typeof(byte[])) { t.B(0xA5); t.W.Write((ushort)8000); }
             else
             {
                 kinds[i] = typeof(string);
@@ -320,16 +317,16 @@ class TdsSession
         }
     }
 
-    static int Size(Type ft) => ft == typeof(byte) ? 1 : ft == typeof(short) ? 2 : ft == typeof(int) ? 4 : 8;
+    static int Size(Type ft) => ft == typeof(short) ? 2 : ft == typeof(int) ? 4 : 8;
     static int DecimalLength(int p) => p <= 9 ? 5 : p <= 19 ? 9 : p <= 28 ? 13 : 17;
 
     static void WriteValue(Tokens t, Type kind, object v, int prec, int scale)
     {
         var w = t.W;
-        if (kind == typeof(string) || kind == typeof(byte[]))
+        if (kind == typeof(string))
         {
             if (v == null) { w.Write((ushort)0xFFFF); return; }
-            var b = v as byte[] ?? Encoding.Unicode.GetBytes(Convert.ToString(v, CultureInfo.InvariantCulture));
+            var b = Encoding.Unicode.GetBytes(Convert.ToString(v, CultureInfo.InvariantCulture));
             w.Write((ushort)b.Length); w.Write(b);
         }
         else if (v == null) t.B(0);
@@ -350,9 +347,6 @@ class TdsSession
             w.Write((dt.Date - new DateTime(1900, 1, 1)).Days);
             w.Write((uint)Math.Round(dt.TimeOfDay.Ticks * 300.0 / TimeSpan.TicksPerSecond));
         }
-        else if (kind == typeof(bool)) { t.B(1); t.B((bool)v ? 1 : 0); }
-        else if (kind == typeof(double)) { t.B(8); w.Write((double)v); }
-        else if (kind == typeof(float)) { t.B(4); w.Write((float)v); }
         else
         {
             int size = Size(kind);
