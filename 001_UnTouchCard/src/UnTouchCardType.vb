@@ -16,7 +16,7 @@ Public Class UnTouchCardType
 
     ''' <summary>
     ''' -1 marks that no reader is open. dev_init opens one only while this is negative, and
-    ''' dev_Exit sets it back.
+    ''' dev_Exit or a failed key load sets it back.
     ''' </summary>
     Dim _icdev As Integer = -1
     Dim _carMode As Integer = 1
@@ -187,6 +187,7 @@ Public Class UnTouchCardType
                 Return True
             Else
                 rf_exit(_icdev)
+                _icdev = -1
                 Return False
             End If
         Else
@@ -195,6 +196,7 @@ Public Class UnTouchCardType
                 Return True
             Else
                 rf_exit(_icdev)
+                _icdev = -1
                 Return False
             End If
         End If
@@ -210,6 +212,7 @@ Public Class UnTouchCardType
                 Return True
             Else
                 rf_exit(_icdev)
+                _icdev = -1
                 Return False
             End If
         Else
@@ -218,6 +221,7 @@ Public Class UnTouchCardType
                 Return True
             Else
                 rf_exit(_icdev)
+                _icdev = -1
                 Return False
             End If
         End If
@@ -250,9 +254,11 @@ Public Class UnTouchCardType
         Dim strValue As String
         ' VB array bounds are inclusive, so this buffer has 17 bytes, indices 0 to 16.
         Dim CardNo(16) As Byte
-        ' The status goes to st but is not checked here; after a failed read the buffer stays all
-        ' zero bytes.
+        ' A failed read returns "-1", the failure value rf_ReadText checks for.
         st = rf_read(_icdev, blockNo, CardNo(0))
+        If st <> 0 Then
+            Return "-1"
+        End If
         CardstrNo = String.Empty
         strValue = String.Empty
         CardstrNo = st.ToString("X")
@@ -282,7 +288,7 @@ Public Class UnTouchCardType
     '退出
     Function dev_Exit() As Boolean
         ' Closes the handle and sets _icdev to -1, so the next dev_init opens the reader again.
-        If _icdev > 0 Then
+        If _icdev >= 0 Then
             st = rf_reset(_icdev, 60)
             st = rf_exit(_icdev)
             st = -1
@@ -344,6 +350,7 @@ Public Class UnTouchCardType
         Else
             dev_beep(erroBeepTime)
             rf_exit(_icdev)
+            _icdev = -1
             Return False
         End If
     End Function
@@ -377,7 +384,7 @@ Public Class UnTouchCardType
                     writeBlock = _secNo * 4 + 2
                     intBlock = CInt(writeBlock.ToString.Trim)
                     st = rf_initval(_icdev, intBlock, CInt(0))
-                    Return True
+                    Return st = 0
                 Else
                     Return False
                 End If
@@ -407,18 +414,23 @@ Public Class UnTouchCardType
             ' ToShortDateString and ToLongTimeString follow the current culture, so the stored
             ' text and its length vary with machine settings.
             tmpCardD1 = System.Text.Encoding.Default.GetBytes(System.DateTime.Now.Date.ToShortDateString.Trim)
+            Array.Resize(tmpCardD1, 17)
             st = rf_write(_icdev, intBlock, tmpCardD1(0))
+            If st <> 0 Then
+                Return False
+            End If
             writeBlock = _secNo * 4 + 1
             intBlock = Short.Parse(writeBlock.ToString.Trim)
             tmpCardD2 = New Byte(16) {}
             tmpCardD2 = System.Text.Encoding.Default.GetBytes(System.DateTime.Now.ToLongTimeString.Trim)
+            Array.Resize(tmpCardD2, 17)
             st = rf_write(_icdev, intBlock, tmpCardD2(0))
             If st = 0 Then
                 tmpCardD3 = New Byte(16) {}
                 writeBlock = _secNo * 4 + 2
                 intBlock = CInt(writeBlock.ToString.Trim)
                 st = rf_write(_icdev, intBlock, tmpCardD3(0))
-                Return True
+                Return st = 0
             Else
                 Return False
             End If
@@ -519,7 +531,7 @@ Public Class UnTouchCardType
                     writeBlock = _secNo * 4 + 2
                     intBlock = CInt(writeBlock.ToString.Trim)
                     st = rf_write(_icdev, intBlock, tmpCard(0))
-                    Return True
+                    Return st = 0
                 Else
                     Return False
                 End If
@@ -552,7 +564,7 @@ Public Class UnTouchCardType
                     writeBlock = _secNo * 4 + 2
                     intBlock = CInt(writeBlock.ToString.Trim)
                     st = rf_write(_icdev, intBlock, tmpCard(0))
-                    Return True
+                    Return st = 0
                 Else
                     Return False
                 End If
@@ -584,7 +596,7 @@ Public Class UnTouchCardType
                     writeBlock = _secNo * 4 + 2
                     intBlock = CInt(writeBlock.ToString.Trim)
                     st = rf_initval(_icdev, intBlock, CInt(0))
-                    Return True
+                    Return st = 0
                 Else
                     Return False
                 End If

@@ -81,8 +81,28 @@ Public Class UnTouchCardTypeTests
         Assert.True(_card.m1_initPartA())
         Assert.Equal("", _card.m1_ReadText(40))
         Assert.Equal(0, _card.m1_ReadVal(41))
+        Assert.True(_card.m1_initPartB())
+        Assert.Equal(Date.Now.ToShortDateString, _card.m1_ReadText(40))
         Assert.True(_card.m1_Halt())
         Assert.Equal(-1, _card.m1_ReadVal(41))
+        Assert.Equal("-1", _card.m1_ReadText(40))
+    End Sub
+
+    <Fact>
+    Public Sub FailedKeyLoadsAndWritesAreReported()
+        _card.dev_init()
+        _card.keyMode = 3
+        Assert.False(_card.m1_load_keyA())
+        Assert.True(_card.dev_init())
+        Assert.NotEqual("-1", _card.m1_getCarNo())
+        Assert.False(_card.dev_loadkey_Factory())
+        Assert.True(_card.dev_init())
+        _card.m1_getCarNo()
+        _card.secNo = 0
+        _card.keyMode = 4
+        _card.dev_loadkey_Factory()
+        Assert.True(_card.m1_authentic())
+        Assert.False(_card.m1_initPartB())
     End Sub
 
     <Fact>
