@@ -119,7 +119,7 @@ Public Class TouchCardType
         Return True
     End Function
     Public Function rd_setsc_md(ByVal Mode As Integer) As Boolean
-        rd = setsc_md(RDicdev, 1)
+        rd = setsc_md(RDicdev, Mode)
         If rd <> 0 Then
             rd_exit()
             Return False
@@ -127,8 +127,9 @@ Public Class TouchCardType
         Return True
     End Function
     Public Function rd_exit() As Boolean
-        ' ic_exit is called only for a handle above zero. Otherwise this beeps and returns False.
-        If RDicdev > 0 Then
+        ' ic_exit is called only for an open handle, zero or above. Otherwise this beeps and
+        ' returns False.
+        If RDicdev >= 0 Then
             rd = ic_exit(RDicdev)
             If rd <> 0 Then
                 MsgBox("IC卡系统出错,请重新启动IC卡程序!", MsgBoxStyle.Critical, "系统提示")
@@ -141,7 +142,7 @@ Public Class TouchCardType
             Return False
         End If
     End Function
-    Public Function rd_srd4428(ByVal offset As Integer, ByVal length As Integer, ByVal data As String, Optional ByVal strType As String = "") As Boolean
+    Public Function rd_srd4428(ByVal offset As Integer, ByVal length As Integer, ByRef data As String, Optional ByVal strType As String = "") As Boolean
         ' The native call writes into this string in place, so it must be sized to length first.
         data = Space(length)
         rd = srd_4428(RDicdev, offset, length, data)
@@ -236,8 +237,8 @@ Public Class TouchCardType
                 Return False
             End If
             ' Writes 0xFF in 2-byte steps at offsets 27, 29, ... 1019, which is 497 writes ending
-            ' at offset 1020.
-            While i <= 1019
+            ' at offset 1020; the first failed write ends the loop.
+            While i <= 1019 AndAlso rd = 0
                 strBlock = Chr(255) & Chr(255)
                 rd = swr_4428(RDicdev, i, 2, strBlock)
                 i = i + 2

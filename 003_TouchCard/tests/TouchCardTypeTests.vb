@@ -73,7 +73,9 @@ Public Class TouchCardTypeTests
         Assert.True(_card.rd_chk4428())
         Assert.True(_card.rd_swr4428("PP", 100, 5, "hello"))
         Assert.Equal("hello", _card.rd_GetDataRd4428(100, 5, ""))
-        Assert.True(_card.rd_srd4428(100, 5, ""))
+        Dim data As String = ""
+        Assert.True(_card.rd_srd4428(100, 5, data))
+        Assert.Equal("hello", data)
     End Sub
 
     <Fact>
