@@ -118,7 +118,7 @@ namespace SIPS
                 // Quotes in fxlnr are dropped rather than doubled, so the stored repair text loses
                 // them.
                 vSql = vSql + "insert into tb_xlgw_valsanex(fwtsh,fgwh,fxlnr,fxlgs,fsp,fpggs)values('" +
-                  strwtsh.Replace("'", "''") + "','" + vgwdm.Replace("'", "''") + "','" +
+                  strwtsh.Trim().Replace("'", "''") + "','" + vgwdm.Replace("'", "''") + "','" +
                   vDt.Rows[i]["fxlnr"].ToString().Trim().Replace("'", "") + "'," + ToSqlNumber(vDt.Rows[i]["fxlgs"]) + ",'" +
                   vDt.Rows[i]["fsp"].ToString().Trim().Replace("'", "''") + "'," + ToSqlNumber(vDt.Rows[i]["fpggs"]) + ")\r\n";
             }
@@ -175,7 +175,7 @@ namespace SIPS
                 vSql = vSql + "insert into tb_ckmx_valsanex(fdjh,fckdm,fckdm_valsanex,fpjdm,fpjmc,fcw,fsl,fgj,fgjje,fdj,fje,fsp,fdqkc,flag,ITEM_ID)values('" +
                     strwtsh.Trim().Replace("'", "''") + "','" + vck.Replace("'", "''") + "','" +
                     vckdm_valsanex.Replace("'", "''") + "','" + vDt.Rows[i]["fpjdm"].ToString().Replace("'","") + "','" +
-                    vDt.Rows[i]["fpjmc"].ToString().Trim().Replace("'", "") + "','" + vcw.Replace("'", "''") + "'," + ToSqlNumber(vDt.Rows[i]["fsl"]) + "," +
+                    vpjmc.Replace("'", "") + "','" + vcw.Replace("'", "''") + "'," + ToSqlNumber(vDt.Rows[i]["fsl"]) + "," +
                     ToSqlNumber(vDt.Rows[i]["fgj"]) + "," + ToSqlNumber(vDt.Rows[i]["fgjje"]) + "," + ToSqlNumber(vDt.Rows[i]["fdj"]) + "," +
                     ToSqlNumber(vDt.Rows[i]["fje"]) + ",'" + vDt.Rows[i]["fsp"].ToString().Trim().Replace("'", "''") + "'," + ToSqlNumber(vDt.Rows[i]["fdqkc"]) + ",0," + ToSqlNumber(vDt.Rows[i]["ITEM_ID"])
                     + ")\r\n";
@@ -231,7 +231,7 @@ namespace SIPS
                 vSql = vSql + "insert into tb_ckmx_valsanex(fdjh,fckdm,fckdm_valsanex,fpjdm,fpjmc,fcw,fsl,fgj,fgjje,fdj,fje,fsp,fdqkc,flag,ITEM_ID)values('" +
                     strwtsh.Trim().Replace("'", "''") + "','" + vck.Replace("'", "''") + "','" +
                     vckdm_valsanex.Replace("'", "''") + "','" + vDt.Rows[i]["fpjdm"].ToString().Replace("'","") + "','" +
-                    vDt.Rows[i]["fpjmc"].ToString().Trim().Replace("'", "") + "','" + vcw.Replace("'", "''") + "'," + ToSqlNumber(vDt.Rows[i]["fsl"]) + "," +
+                    vpjmc.Replace("'", "") + "','" + vcw.Replace("'", "''") + "'," + ToSqlNumber(vDt.Rows[i]["fsl"]) + "," +
                     ToSqlNumber(vDt.Rows[i]["fgj"]) + "," + ToSqlNumber(vDt.Rows[i]["fgjje"]) + "," + ToSqlNumber(vDt.Rows[i]["fdj"]) + "," +
                     ToSqlNumber(vDt.Rows[i]["fje"]) + ",'',0,0," + ToSqlNumber(vDt.Rows[i]["ITEM_ID"])
                     + ")\r\n";
@@ -365,16 +365,23 @@ namespace SIPS
             }
             else
             {
-                DBUtility.DbHelperSQL.OpenConnect();
-                DBUtility.DbHelperSQL.subBeginTransaction();
-                string vSql = "delete [192.168.1.119].BIMP_070011.dbo.tb_cllx where fcllx='test'";
+                try
+                {
+                    DBUtility.DbHelperSQL.OpenConnect();
+                    DBUtility.DbHelperSQL.subBeginTransaction();
+                    string vSql = "delete [192.168.1.119].BIMP_070011.dbo.tb_cllx where fcllx='test'";
 
-                DbHelperSQL.subExcuteSQL(vSql);
-                vSql = "insert into [192.168.1.119].BIMP_070011.dbo.tb_cllx(fcmpno,fpp,fcxdl,fcllx) ";
-                vSql = vSql + "select 'SD63870J','东风标致','A94','test' from tb_cllx where fcllx='J0FC0' ";
-                DbHelperSQL.subExcuteSQL(vSql);
-                DBUtility.DbHelperSQL.subEndTransaction();
-                DBUtility.DbHelperSQL.CloseConnect();
+                    DbHelperSQL.subExcuteSQL(vSql);
+                    vSql = "insert into [192.168.1.119].BIMP_070011.dbo.tb_cllx(fcmpno,fpp,fcxdl,fcllx) ";
+                    vSql = vSql + "select 'SD63870J','东风标致','A94','test' from tb_cllx where fcllx='J0FC0' ";
+                    DbHelperSQL.subExcuteSQL(vSql);
+                    DBUtility.DbHelperSQL.subEndTransaction();
+                }
+                finally
+                {
+                    // Ends an unfinished transaction (rolled back) and closes the connection.
+                    DBUtility.DbHelperSQL.CloseConnect();
+                }
             }
 
         }

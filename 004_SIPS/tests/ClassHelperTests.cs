@@ -64,14 +64,14 @@ namespace SIPS.Tests
         public void S6_Get_Ckmx_CopiesTheOrdersPartsLines()
         {
             SipsDb.Dms("delete from TT_RO_REPAIR_PART");
-            SipsDb.Dms("insert into TT_RO_REPAIR_PART values(?,?,?,?,?,?,?,?,?,?,?,?,?)", "20123456789", "DMS01", "P001", "机油滤清器", "S", 2m, 10m, 20m, 15m, 30m, "A01", 8m, 7);
+            SipsDb.Dms("insert into TT_RO_REPAIR_PART values(?,?,?,?,?,?,?,?,?,?,?,?,?)", "20123456789", "DMS01", "P001", "机油滤清器总成^ABCDEFGHIJKLMNOP", "S", 2m, 10m, 20m, 15m, 30m, "A01", 8m, 7);
             SipsDb.Shop("delete from tb_ck_valsanex");
             SipsDb.Shop("insert into tb_ck_valsanex(fckdm,fckdm_new) values(@p0,@p1)", "01", "DMS01");
             SipsDb.Shop("delete from tb_ckmx_valsanex");
 
             Call(() => helper.Get_Ckmx(SipsDb.Server, SipsDb.User, SipsDb.Password, SipsDb.Database, "AB123456789"));
 
-            Assert.Equal("AB123456789|01|DMS01|P001|机油滤清器|A01|2.00|10.00|20.00|15.00|30.00|S|8.00|0|7",
+            Assert.Equal("AB123456789|01|DMS01|P001|机油滤清器总成ABCDEFGHIJKLM|A01|2.00|10.00|20.00|15.00|30.00|S|8.00|0|7",
                 Rows(SipsDb.Shop("select fdjh,fckdm,fckdm_valsanex,fpjdm,fpjmc,fcw,fsl,fgj,fgjje,fdj,fje,fsp,fdqkc,flag,ITEM_ID from tb_ckmx_valsanex")));
         }
 
@@ -79,14 +79,14 @@ namespace SIPS.Tests
         public void S7_Get_Xspj_CopiesTheSalesLines()
         {
             SipsDb.Dms("delete from TT_SALES_PART_ITEM");
-            SipsDb.Dms("insert into TT_SALES_PART_ITEM values(?,?,?,?,?,?,?,?,?,?,?,?)", "XS0001", "DMS01", "P002", "刹车片", 1m, 80m, 120m, 80m, 120m, 3, "张三", "B01");
+            SipsDb.Dms("insert into TT_SALES_PART_ITEM values(?,?,?,?,?,?,?,?,?,?,?,?)", "XS0001", "DMS01", "P002", "刹车片^ABCDEFGHIJKLMNOPQRS", 1m, 80m, 120m, 80m, 120m, 3, "张三", "B01");
             SipsDb.Shop("delete from tb_ck_valsanex");
             SipsDb.Shop("insert into tb_ck_valsanex(fckdm,fckdm_new) values(@p0,@p1)", "01", "DMS01");
             SipsDb.Shop("delete from tb_ckmx_valsanex");
 
             Call(() => helper.Get_Xspj(SipsDb.Server, SipsDb.User, SipsDb.Password, SipsDb.Database, "XS0001"));
 
-            Assert.Equal("XS0001|01|DMS01|P002|刹车片|B01|1.00|80.00|80.00|120.00|120.00||0.00|0|3",
+            Assert.Equal("XS0001|01|DMS01|P002|刹车片ABCDEFGHIJKLMNOPQ|B01|1.00|80.00|80.00|120.00|120.00||0.00|0|3",
                 Rows(SipsDb.Shop("select fdjh,fckdm,fckdm_valsanex,fpjdm,fpjmc,fcw,fsl,fgj,fgjje,fdj,fje,fsp,fdqkc,flag,ITEM_ID from tb_ckmx_valsanex")));
         }
 
