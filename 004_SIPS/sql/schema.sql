@@ -43,7 +43,7 @@ create table tb_sypj_jgtbls (
 
 -- 单据号控制
 create table tb_djhctrl (
-    fdjhlx varchar(50),
+    fdjhlx varchar(50) primary key,
     fmaxdjh varchar(50)
 );
 

@@ -1,4 +1,5 @@
 using System;
+using System.Collections.Generic;
 using System.Windows.Forms;
 using System.Data;
 using System.Drawing;
@@ -167,9 +168,9 @@ namespace SIPS
         /// <summary>
         /// Merges vertical runs of equal text in the listed columns. Text is drawn only on the
         /// first row of a run, and a bottom border only where the next row differs or at the last
-        /// row. Equal values must be adjacent. Neighbour values are compared with ToString, and
-        /// DrawString needs a string value; a failure there leaves e.Handled false, so the default
-        /// painting runs.
+        /// row. Equal values must be adjacent. Neighbour values are compared as text, an empty cell
+        /// as "", and DrawString needs a string value; a failure there leaves e.Handled false, so
+        /// the default painting runs.
         /// </summary>
         public static void dgv_CellPainting(int[] index, System.Windows.Forms.DataGridView dgv, System.Windows.Forms.DataGridViewCellPaintingEventArgs e)
         {
@@ -193,7 +194,7 @@ namespace SIPS
                             e.Graphics.FillRectangle(backColorBrush, e.CellBounds);
 
                             // 画 Grid 边线（仅画单元格的底边线和右边线） 
-                            if (e.RowIndex < dgv.Rows.Count - 1 && dgv.Rows[e.RowIndex + 1].Cells[e.ColumnIndex].Value.ToString() != e.Value.ToString())
+                            if (e.RowIndex < dgv.Rows.Count - 1 && Convert.ToString(dgv.Rows[e.RowIndex + 1].Cells[e.ColumnIndex].Value) != Convert.ToString(e.Value))
                                 e.Graphics.DrawLine(gridLinePen, e.CellBounds.Left, e.CellBounds.Bottom - 1, e.CellBounds.Right - 1, e.CellBounds.Bottom - 1);
                             if (e.RowIndex == dgv.Rows.Count - 1)
                                 e.Graphics.DrawLine(gridLinePen, e.CellBounds.Left, e.CellBounds.Bottom - 1, e.CellBounds.Right - 1, e.CellBounds.Bottom - 1);
@@ -203,7 +204,7 @@ namespace SIPS
                             if (e.Value != null)
                             {
                                 //跟上一行比较，如果值相同则不重复绘制 
-                                if (e.RowIndex > 0 && dgv.Rows[e.RowIndex - 1].Cells[e.ColumnIndex].Value.ToString() == e.Value.ToString())
+                                if (e.RowIndex > 0 && Convert.ToString(dgv.Rows[e.RowIndex - 1].Cells[e.ColumnIndex].Value) == e.Value.ToString())
                                 {
                                     // 不需画 
                                 }
@@ -257,23 +258,27 @@ namespace SIPS
                     // restarts at "<yyMMdd>0001".
                     if (ds.Tables[0].Rows[0]["fmaxdjh"].ToString().Substring(0, 6) == sDate.Substring(2, 6))
                     {
-                        sXlh = (System.Convert.ToInt64(ds.Tables[0].Rows[0]["fmaxdjh"].ToString().Trim()) + 1).ToString().Trim();
+                        sXlh = sDate.Substring(2, 6) + (System.Convert.ToInt64(ds.Tables[0].Rows[0]["fmaxdjh"].ToString().Trim().Substring(6)) + 1).ToString("0000");
                     }
                     else
                     {
                         sXlh = sDate.Substring(2, 6).Trim() + "0001";
                     }
-                    vSql = "update tb_djhctrl set fmaxdjh = '" + sXlh + "' where fdjhlx = '" + strDjhlx.Replace("'", "''") + "' ";
+                    // Only the row still holding the value read above is updated, so of two
+                    // callers that read the same value one writes nothing and gets "".
+                    vSql = "update tb_djhctrl set fmaxdjh = '" + sXlh + "' where fdjhlx = '" + strDjhlx.Replace("'", "''") + "' and fmaxdjh = '" + ds.Tables[0].Rows[0]["fmaxdjh"].ToString().Replace("'", "''") + "' ";
                 }
                 else
                 {
                     sXlh = sDate.Substring(2, 6).Trim() + "0001";
                     vSql = "insert into tb_djhctrl(fdjhlx,fmaxdjh) values('" + strDjhlx.Replace("'", "''") + "','" + sXlh + "')";
                 }
-                // If the write fails, a message is shown but the new number is still returned.
-                if (!DbHelperSQL.ExecuteSql(vSql))
+                // If the write fails or finds the number already taken, a message is shown and ""
+                // is returned.
+                if (DbHelperSQL.ExecuteSqlTran(strDjhlx, new List<string> { vSql }) != 1)
                 {
                     MessageBox.Show("创建【" + strDjhlx + "】单据号失败!", "系统提示", MessageBoxButtons.OK);
+                    return "";
                 }
                 return sPrefix + sXlh;
             }

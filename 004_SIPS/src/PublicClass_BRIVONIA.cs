@@ -1,4 +1,5 @@
 using System;
+using System.Collections.Generic;
 using System.Data;
 using System.Text;
 using System.Windows.Forms;
@@ -65,19 +66,15 @@ namespace SIPS
         /// </summary>
         private static string GetConnectionString()
         {
-            StringBuilder strSql = new StringBuilder();
             // Builds a SQL Server login string from the static fields, with a 30-second connect
-            // timeout.
-            strSql.Append("Persist Security Info=False;");
-            strSql.Append("User ID=");
-            strSql.Append(strServerUserID);
-            strSql.Append(";Password=");
-            strSql.Append(strServerPWD);
-            strSql.Append(";Initial Catalog=");
-            strSql.Append(strServerDataBase);
-            strSql.Append(";Server=");
-            strSql.Append(strServerIP);
-            strSql.Append(";Connection timeout=30");
+            // timeout. The builder quotes values that hold ";" or "=".
+            SqlConnectionStringBuilder strSql = new SqlConnectionStringBuilder();
+            strSql.PersistSecurityInfo = false;
+            strSql.UserID = strServerUserID;
+            strSql.Password = strServerPWD;
+            strSql.InitialCatalog = strServerDataBase;
+            strSql.DataSource = strServerIP;
+            strSql.ConnectTimeout = 30;
 
             return strSql.ToString().Trim();
         }
@@ -226,17 +223,11 @@ namespace SIPS
                     ds = DbHelperSQL.Query(strSql);
                     if (ds.Tables[0].Rows.Count > 0)
                     {
-                        // The sequence is always the last 4 characters of the stored value,
-                        // whatever its total length.
+                        // The sequence is everything after the 4-digit year, so it keeps counting
+                        // past 9999.
                         int intLeng = ds.Tables[0].Rows[0]["fmaxdjh"].ToString().Trim().Length - 4;
-                        strMaxNO = ds.Tables[0].Rows[0]["fmaxdjh"].ToString().Trim().Substring(intLeng, 4);//单号最后的4位表示顺序号
-                        // This is an ordinal string compare on a 4-digit string. Once the value
-                        // reaches "9999" it is not incremented, so the same number is handed out
-                        // again.
-                        if (strMaxNO.CompareTo("9999") < 0)
-                        {
-                            strMaxNO = (Convert.ToInt32(strMaxNO.ToString().Trim()) + 1).ToString().Trim();
-                        }
+                        strMaxNO = ds.Tables[0].Rows[0]["fmaxdjh"].ToString().Trim().Substring(4, intLeng);//单号年份后的部分表示顺序号
+                        strMaxNO = (Convert.ToInt32(strMaxNO.ToString().Trim()) + 1).ToString().Trim();
                         // Left-pads the incremented value back to 4 digits, e.g. stored "20240009"
                         // gives "0009", then 10, then "0010", which produces "20240010".
                         if (strMaxNO.Trim().Length == 1)
@@ -254,7 +245,9 @@ namespace SIPS
                         // The result is the year plus the padded sequence, with no separator.
                         strMaxDjh = strTime + strMaxNO;
 
-                        strSql = "update  tb_djhctrl set fmaxdjh = '" + strMaxDjh + "' where fdjhlx = '" + SqlText(strDjhType) + "' ";
+                        // Only the row still holding the value read above is updated, so of two
+                        // callers that read the same value one writes nothing and gets "".
+                        strSql = "update  tb_djhctrl set fmaxdjh = '" + strMaxDjh + "' where fdjhlx = '" + SqlText(strDjhType) + "' and fmaxdjh = '" + SqlText(ds.Tables[0].Rows[0]["fmaxdjh"].ToString()) + "' ";
                     }
                     else
                     {
@@ -263,7 +256,10 @@ namespace SIPS
 
                         strSql = "insert into tb_djhctrl(fdjhlx,fmaxdjh) values('" + SqlText(strDjhType) + "','" + strMaxDjh + "')";
                     }
-                    DbHelperSQL.ExecuteSql(strSql);
+                    if (DbHelperSQL.ExecuteSqlTran(strDjhType, new List<string> { strSql }) != 1)
+                    {
+                        return "";
+                    }
                 }
                 else
                 {
@@ -278,7 +274,7 @@ namespace SIPS
                         //判断上次生成单号的年月 是否和本次相同
                         if (ds.Tables[0].Rows[0]["fmaxdjh"].ToString().Substring(0, 6) == strDate)
                         {
-                            strMaxDjh = (Convert.ToInt64(ds.Tables[0].Rows[0]["fmaxdjh"].ToString().Trim()) + 1).ToString();
+                            strMaxDjh = strDate + (Convert.ToInt64(ds.Tables[0].Rows[0]["fmaxdjh"].ToString().Trim().Substring(6)) + 1).ToString("0000");
                         }
                         else
                         {
@@ -286,7 +282,7 @@ namespace SIPS
                             // "2024060001".
                             strMaxDjh = strDate + "0001";
                         }
-                        strSql = "update tb_djhctrl set fmaxdjh = '" + strMaxDjh + "' where fdjhlx = '" + SqlText(strDjhType) + "' ";
+                        strSql = "update tb_djhctrl set fmaxdjh = '" + strMaxDjh + "' where fdjhlx = '" + SqlText(strDjhType) + "' and fmaxdjh = '" + SqlText(ds.Tables[0].Rows[0]["fmaxdjh"].ToString()) + "' ";
                     }
                     else
                     {
@@ -295,10 +291,13 @@ namespace SIPS
                         strSql = "insert into tb_djhctrl(fdjhlx,fmaxdjh) values('" + SqlText(strDjhType) + "','" + strMaxDjh + "')";
                     }
                     // The new maximum is written before the caller gets the number, so every call
-                    // uses up one number.
-                    DbHelperSQL.ExecuteSql(strSql);
+                    // uses up one number; a failed write returns "".
+                    if (DbHelperSQL.ExecuteSqlTran(strDjhType, new List<string> { strSql }) != 1)
+                    {
+                        return "";
+                    }
                     //格式化最终返回的单号
-                    strMaxDjh = strMaxDjh.Trim().Substring(0, 6) + strCut + strMaxDjh.Trim().Substring(6, 4);
+                    strMaxDjh = strMaxDjh.Trim().Substring(0, 6) + strCut + strMaxDjh.Trim().Substring(6);
                 }
                 return strMaxDjh;
 	        }

@@ -196,7 +196,7 @@ namespace SIPS
             {
                 string strSql = string.Empty;
                 strSql = "SELECT distinct a.stock_in_no as frkdjh,a.provider_code as fkhh,a.provider_name as fgysmc,a.tax as fsl,case when a.is_finished='12781001' then '已入库' else '未并库' end frkbz,\r\n";
-                strSql += "a.total_amount as fjehj_bhs,a.before_tax_amount as fjehj_hs,a.finished_date as frkrq,'F' as fexistflag \r\n";
+                strSql += "a.before_tax_amount as fjehj_bhs,a.total_amount as fjehj_hs,a.finished_date as frkrq,'F' as fexistflag \r\n";
                 strSql += "FROM TT_PART_BUY a \r\n";
                 strSql += "join TT_PART_BUY_ITEM b on a.stock_in_no=b.stock_in_no \r\n";
                 strSql += "where 1=1 ";

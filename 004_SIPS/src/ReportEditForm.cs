@@ -169,6 +169,10 @@ namespace SIPS
             if (this.strStatus == "N")
             {
                 this.txtbhdh.Text = PublicClass.F_CreatMaxDjh("报货单号");
+                if (this.txtbhdh.Text == "")
+                {
+                    return;
+                }
             }
             DBUtility.DbHelperSQL.OpenConnect();
             DBUtility.DbHelperSQL.subBeginTransaction();
@@ -320,7 +324,7 @@ namespace SIPS
                 {
                     for (int i = 0; i < dtBhmx.Rows.Count; i++)
                     {
-                        if (strfpjdm == dtBhmx.Rows[i]["fpjdm"].ToString().Trim() && strfbhbm == dtBhmx.Rows[i]["fbhbm"].ToString().Trim() && Convert.ToInt16(dtBhmx.Rows[i]["fid"].ToString().Trim()) == 0)
+                        if (strfpjdm == dtBhmx.Rows[i]["fpjdm"].ToString().Trim() && strfbhbm == dtBhmx.Rows[i]["fbhbm"].ToString().Trim() && Convert.ToInt32(dtBhmx.Rows[i]["fid"].ToString().Trim()) == 0)
                         {
                             dtBhmx.Rows.RemoveAt(i);
                             break;
@@ -410,7 +414,7 @@ namespace SIPS
                 txtpjdm.Focus();
                 return;
             }
-            if (Convert.ToInt16(detailGrid.CurrentRow.Cells["colid2"].Value) > 0)
+            if (Convert.ToInt32(detailGrid.CurrentRow.Cells["colid2"].Value) > 0)
             {
                 MessageBox.Show("当前记录已保存不能删除!", "系统提示", MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
                 txtpjdm.Focus();
@@ -418,7 +422,7 @@ namespace SIPS
             }
             if (MessageBox.Show("确认删除?", "系统提示", MessageBoxButtons.YesNo, MessageBoxIcon.Question) == System.Windows.Forms.DialogResult.Yes)
             {
-                this.dtBhmx.Rows.RemoveAt(detailGrid.CurrentRow.Index);
+                this.dtBhmx.Rows.Remove(((DataRowView)detailGrid.CurrentRow.DataBoundItem).Row);
                 this.detailGrid.Refresh();
             }
             #region 清空文本
@@ -548,7 +552,7 @@ namespace SIPS
 
         private void dgvbhd_mx_RowPrePaint(object sender, DataGridViewRowPrePaintEventArgs e)
         {
-            if (Convert.ToInt16(detailGrid.Rows[e.RowIndex].Cells["colid2"].Value.ToString()) > 0)
+            if (Convert.ToInt32(detailGrid.Rows[e.RowIndex].Cells["colid2"].Value.ToString()) > 0)
             {
                 this.detailGrid.Rows[e.RowIndex].DefaultCellStyle.BackColor = System.Drawing.Color.Aquamarine;
             }

@@ -174,6 +174,14 @@ namespace SIPS
                 Sub_MakeProgress(20, "GET", "差异配件查询");
                 dsSVWPJ = PublicClass_VALSANEX.GetPj_VALSANEX(strWhere,strPjdm,strPjmc,strPydm);
 
+                if (dsSVWPJ == null)
+                {
+                    MessageBox.Show("查询失败!", "系统提示",
+                        MessageBoxButtons.OK, MessageBoxIcon.Information);
+                    Sub_MakeProgress(0, "", "");
+                    return;
+                }
+
                 foreach (DataRow r in dsSVWPJ.Rows)
                 {
                     for (int i = 0; i < r.ItemArray.Length; i++)
@@ -184,14 +192,6 @@ namespace SIPS
                             r[i] = StringHelper.ChkSQL(r[i].ToString());
                         }
                     }
-                }
-
-                if (dsSVWPJ == null)
-                {
-                    MessageBox.Show("查询失败!", "系统提示",
-                        MessageBoxButtons.OK, MessageBoxIcon.Information);
-                    Sub_MakeProgress(0, "", "");
-                    return;
                 }
                 if (dsSVWPJ.Rows.Count == 0)
                 {
@@ -558,6 +558,11 @@ namespace SIPS
                 DbHelperSQL.subBeginTransaction();
 
                 string strTbth = PublicClass.F_CreatMaxDjh("同步批号");
+                if (strTbth == "")
+                {
+                    Sub_MakeProgress(0, "", "");
+                    return;
+                }
                 for (int i = 0; i < dgvTb.Rows.Count; i++)
                 {
                     if (dgvTb.Rows[i].Cells["colSel"].Value.ToString() == "√")
@@ -615,12 +620,12 @@ namespace SIPS
                 } 
 
                 Sub_MakeProgress(100, "GET", "同步数据");
+                DbHelperSQL.subEndTransaction();
 
                 MessageBox.Show("同步成功!", "提示提示",
                         MessageBoxButtons.OK, MessageBoxIcon.Information);
                 dtTb.Clear();
                 dgvTb.DataSource = null;
-                DbHelperSQL.subEndTransaction();
                 Sub_MakeProgress(0, "", "");
                 return;
             }

@@ -236,8 +236,9 @@ namespace SIPS
                     srfile.Dispose();
                 }
             }
-            catch
+            catch (Exception ex)
             {
+                MessageBox.Show("读取配置文件失败!" + ex.Message.Trim(), "系统提示");
             }
 
             return strResult;

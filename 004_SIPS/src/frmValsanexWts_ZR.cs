@@ -909,7 +909,8 @@ namespace SIPS
 
         private void cmd_sure_Click(object sender, System.EventArgs e)
         {
-            if (txtWtsh.Text.Trim() == "")
+            // An order number typed without the picker has no lines loaded, so it counts as none.
+            if (txtWtsh.Text.Trim() == "" || dtCkmx == null)
             {
                 MessageBox.Show("请先选择需要转入的工单!", "提示提示", MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
                 return;
@@ -961,6 +962,11 @@ namespace SIPS
 
                     // The customer number is fetched before the transaction is opened.
                     strkhh = PublicClass_BRIVONIA.GetMaxDjh("客户号");
+                    if (strkhh == "")
+                    {
+                        MessageBox.Show("创建【客户号】单据号失败!", "系统提示", MessageBoxButtons.OK);
+                        return;
+                    }
                     DbHelperSQL.OpenConnect();
                     // The transaction begins only after the user confirms. Answering No above
                     // returns before any row is written.

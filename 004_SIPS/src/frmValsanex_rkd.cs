@@ -111,12 +111,12 @@ namespace SIPS
                     this.dsRkd.Tables[0].Rows[index]["fexistflag"] = "T";
             }
             // Unless the checkbox is ticked, only headers not yet copied ("F") stay visible. The
-            // row count tested below is taken from the whole table, not from this view.
+            // row count tested below is taken from this view.
             if (!this.chkYzr.Checked)
                 this.dsRkd.Tables[0].DefaultView.RowFilter = "fexistflag='F'";
             else
                 this.dsRkd.Tables[0].DefaultView.RowFilter = " 1=1 ";
-            if (this.dsRkd.Tables[0].Rows.Count == 0)
+            if (this.dsRkd.Tables[0].DefaultView.Count == 0)
             {
                 int num = (int)MessageBox.Show("没有发现记录!", "系统提示", MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
             }
@@ -181,6 +181,8 @@ namespace SIPS
             else
             {
                 string str1 = this.dgRkdj.CurrentRow.Cells["colrkdh"].Value.ToString().Trim();
+                // The lines grid follows the current receipt, however the row was reached.
+                this.dsRkmx.Tables[0].DefaultView.RowFilter = " frkdjh='" + str1 + "' ";
                 // A receipt whose number is already in tb_rkdjh_valsanex is refused, and the message
                 // names the local receipt number it was copied to.
                 DataSet dataSet = DbHelperSQL.Query("select frkdjh,frkdjh_dms from tb_rkdjh_valsanex with(nolock) where frkdjh_dms='" + str1.Replace("'", "''") + "' ", 0);
@@ -209,7 +211,7 @@ namespace SIPS
                         DbHelperSQL.OpenConnect();
                         DbHelperSQL.subBeginTransaction();
                         // The loop walks the rows shown in the lines grid, which is filtered to
-                        // the receipt last selected.
+                        // the current receipt above.
                         for (int index = 0; index < this.dgvrkmx.Rows.Count; ++index)
                         {
                             string Fckdm = string.Empty;

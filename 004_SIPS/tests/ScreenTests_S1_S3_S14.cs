@@ -137,7 +137,7 @@ namespace SIPS.Tests
                 "insert into Tb_Rkmx_valsanex(frkdjh,fpjdm) values('OLD','OLD')");
             SipsDb.Dms("delete from TM_STORAGE_POSITION; delete from TT_PART_BUY; delete from TT_PART_BUY_ITEM; " +
                 "insert into TM_STORAGE_POSITION values('CW01','S1','一号'),('CW09','S9','九号'); " +
-                "insert into TT_PART_BUY values('RK001','G01','供应商一',13,'12781001',100,113,now()),('RK002','G01','供应商一',13,'12781001',10,11.3,now()), " +
+                "insert into TT_PART_BUY values('RK001','G01','供应商一',13,'12781001',113,100,now()),('RK002','G01','供应商一',13,'12781001',10,11.3,now()), " +
                 "('RK003','G02','供应商二',13,'12781001',5,5.65,now()),('RK000','G01','供应商一',13,'12781001',1,1.13,now() - interval '30 days'); " +
                 "insert into TT_PART_BUY_ITEM values('RK001','CW01','P001','机油',2,10,20,11.3,22.6,'桶','A-01','FP1'), " +
                 "('RK001','CW01','P100','空气滤清器总成(进口)^',1.5,50,75,56.5,84.75,'个','B-02','FP1'),('RK002','CW01','P001','机油',1,10,10,11.3,11.3,'桶','A-01','FP2'), " +
@@ -178,8 +178,12 @@ namespace SIPS.Tests
                     FormDriver.Field<Button>(f, "btnQuery").PerformClick();
                     DataGridView heads = FormDriver.Field<DataGridView>(f, "dgRkdj");
                     Assert.Equal(new[] { "RK001", "RK003" }, Column(heads, "colrkdh"));
-                    ClickRow(heads, "colrkdh", "RK001");
-                    Assert.Equal(new[] { "P001", "P100" }, Column(FormDriver.Field<DataGridView>(f, "dgvrkmx"), "colPjdm1"));
+                    ClickRow(heads, "colrkdh", "RK003");
+                    Assert.Equal(new[] { "P200" }, Column(FormDriver.Field<DataGridView>(f, "dgvrkmx"), "colPjdm1"));
+                    // The arrow keys move the current row without a cell click.
+                    DataGridViewRow rk001 = heads.Rows.Cast<DataGridViewRow>().Single(r => r.Cells["colrkdh"].Value.ToString() == "RK001");
+                    heads.CurrentCell = rk001.Cells["colrkdh"];
+                    Assert.Equal("100.00 113.00", rk001.Cells["colje_bhs"].Value + " " + rk001.Cells["colje_hs"].Value);
                     FormDriver.Field<ToolStripButton>(f, "btnSync").PerformClick();
                     Assert.True(f.IsDisposed || !f.Visible);
                 });

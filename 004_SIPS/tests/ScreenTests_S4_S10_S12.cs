@@ -97,6 +97,8 @@ namespace SIPS.Tests
             {
                 d.Steps.Enqueue(f =>
                 {
+                    FormDriver.Field<TextBox>(f, "txtWtsh").Text = "20240500001";
+                    FormDriver.Field<ToolStripButton>(f, "cmd_sure").PerformClick();
                     FormDriver.Field<Button>(f, "btnsel").PerformClick();
                     FormDriver.Field<ToolStripButton>(f, "cmd_sure").PerformClick();
                     FormDriver.Field<Button>(f, "btnsel").PerformClick();
@@ -104,12 +106,13 @@ namespace SIPS.Tests
                 });
                 d.Steps.Enqueue(Pick("20240500001 20240500002", "20240500002"));
                 d.Steps.Enqueue(Pick("20240500001 20240500002", "20240500001"));
+                d.Answers.Enqueue(DialogResult.OK);
                 d.Answers.Enqueue(DialogResult.Yes);
                 d.Answers.Enqueue(DialogResult.OK);
                 d.Answers.Enqueue(DialogResult.Yes);
                 d.Answers.Enqueue(DialogResult.No);
                 Open(d);
-                Assert.Equal(new[] { "确定要转入?", "厂商发料明细中仓位【CW09】未设置对应仓库关系,请设置!",
+                Assert.Equal(new[] { "请先选择需要转入的工单!", "确定要转入?", "厂商发料明细中仓位【CW09】未设置对应仓库关系,请设置!",
                     "确定要转入?", "牌照号【湘A12345】在维修系统中不存在,是否新建?" }, d.Messages);
             }
             Assert.Equal("", Db.Rows("select fkhh from tb_kh union all select fpzh from tb_cl union all select fwtsh from tb_wts union all " +
@@ -313,6 +316,41 @@ namespace SIPS.Tests
                     "请填写牌照号!", "请填写出厂日期!" }, d.Messages);
             }
             Assert.Equal("P001 已到货|P002 已要货", Db.Rows("select fpjdm,fbhzt from tb_dhrb_mx where fbhdh='2405200001' order by fpjdm"));
+        }
+
+        [Fact]
+        public void Delete_RemovesTheChosenLineOfTheSortedGrid_AndRefusesASavedLineWithALargeId()
+        {
+            Report();
+            SipsDb.Shop("insert into tb_dhrb_mx(fid,fbhdh,fbhsj,fbhbm,fbhr,fpjdm,fpjmc,fyhsl,fdhsl,fdhsj,fjfsl,fjfsj,fbhzt) " +
+                "values(40000,'2405200001',@p0,'综合库房','王五','P003','火花塞',1,0,'1900-01-01',0,'1900-01-01','已要货')", DateTime.Today.AddHours(12));
+            using (FormDriver d = new FormDriver())
+            {
+                d.Steps.Enqueue(f =>
+                {
+                    Click(f, "btnQuery");
+                    DataGridView g = F<DataGridView>(f, "dgvBh");
+                    g.CurrentCell = g.Rows[0].Cells["colBhdh"];
+                    Click(f, "btnEdit");
+                });
+                d.Steps.Enqueue(f =>
+                {
+                    Line(f, "综合库房", "P004", "刹车片", "1", "已要货");
+                    Click(f, "btnin");
+                    Line(f, "综合库房", "P005", "雨刮", "1", "已要货");
+                    Click(f, "btnin");
+                    DataGridView g = F<DataGridView>(f, "detailGrid");
+                    g.Sort(g.Columns["colpjdm2"], System.ComponentModel.ListSortDirection.Descending);
+                    g.CurrentCell = g.Rows[0].Cells["colpjdm2"];
+                    Click(f, "btndel");
+                    g.CurrentCell = g.Rows.Cast<DataGridViewRow>().Single(r => r.Cells["colpjdm2"].Value.ToString() == "P003").Cells["colpjdm2"];
+                    Click(f, "btndel");
+                    Assert.Equal("P004 P003 P002 P001", string.Join(" ", g.Rows.Cast<DataGridViewRow>().Select(r => r.Cells["colpjdm2"].Value)));
+                    Click(f, "btnExit");
+                });
+                Open(d, h => h.Show_Bhgl(SipsDb.Server, SipsDb.User, SipsDb.Password, SipsDb.Database, "admin"));
+                Assert.Equal(new[] { "确认删除?", "当前记录已保存不能删除!" }, d.Messages);
+            }
         }
 
         [Fact]
