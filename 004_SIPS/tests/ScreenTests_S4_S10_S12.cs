@@ -273,19 +273,22 @@ namespace SIPS.Tests
                 DateTime.Today, DateTime.Today.AddHours(10), DateTime.Today, DateTime.Today.AddDays(-3), DateTime.Today.AddHours(11));
         }
 
+        // The 报货管理 step that opens the first listed report in ReportEditForm.
+        static void EditFirstReport(Form f)
+        {
+            Click(f, "btnQuery");
+            DataGridView g = F<DataGridView>(f, "dgvBh");
+            g.CurrentCell = g.Rows[0].Cells["colBhdh"];
+            Click(f, "btnEdit");
+        }
+
         [Fact]
         public void Entry_RefusesLinesAndHeadersMissingWhatTheirStatusNeeds_SavingNothing()
         {
             Report();
             using (FormDriver d = new FormDriver())
             {
-                d.Steps.Enqueue(f =>
-                {
-                    Click(f, "btnQuery");
-                    DataGridView g = F<DataGridView>(f, "dgvBh");
-                    g.CurrentCell = g.Rows[0].Cells["colBhdh"];
-                    Click(f, "btnEdit");
-                });
+                d.Steps.Enqueue(EditFirstReport);
                 d.Steps.Enqueue(f =>
                 {
                     DataGridView g = F<DataGridView>(f, "detailGrid");
@@ -326,13 +329,7 @@ namespace SIPS.Tests
                 "values(40000,'2405200001',@p0,'综合库房','王五','P003','火花塞',1,0,'1900-01-01',0,'1900-01-01','已要货')", DateTime.Today.AddHours(12));
             using (FormDriver d = new FormDriver())
             {
-                d.Steps.Enqueue(f =>
-                {
-                    Click(f, "btnQuery");
-                    DataGridView g = F<DataGridView>(f, "dgvBh");
-                    g.CurrentCell = g.Rows[0].Cells["colBhdh"];
-                    Click(f, "btnEdit");
-                });
+                d.Steps.Enqueue(EditFirstReport);
                 d.Steps.Enqueue(f =>
                 {
                     Line(f, "综合库房", "P004", "刹车片", "1", "已要货");
