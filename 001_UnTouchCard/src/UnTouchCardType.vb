@@ -24,9 +24,9 @@ Public Class UnTouchCardType
     ''' <summary>
     ''' Both are private and never reassigned, so every dev_init opens the same port at 115200 baud.
     ''' </summary>
-    Private port As Integer = CInt(0)
+    Private port As Integer = 0
     Private baud As Integer = 115200
-    Private _keyMode As Short = CShort(0)
+    Private _keyMode As Short = 0
 
     Private _secNo As Short
 
@@ -162,8 +162,7 @@ Public Class UnTouchCardType
     End Function
     '设备响声
     Function dev_beep(ByVal beeptime As String)
-        Dim bl As Integer = rf_beep(_icdev, beeptime)
-        Return bl
+        Return rf_beep(_icdev, beeptime)
     End Function
 
     'M1  取卡
@@ -250,26 +249,20 @@ Public Class UnTouchCardType
 
     'M1  读卡
     Function m1_ReadText(ByVal blockNo As Short) As Object
-        Dim CardstrNo As String
-        Dim strValue As String
         ' VB array bounds are inclusive, so this buffer has 17 bytes, indices 0 to 16.
-        Dim CardNo(16) As Byte
+        Dim readData(16) As Byte
         ' A failed read returns "-1", the failure value rf_ReadText checks for.
-        st = rf_read(_icdev, blockNo, CardNo(0))
+        st = rf_read(_icdev, blockNo, readData(0))
         If st <> 0 Then
             Return "-1"
         End If
-        CardstrNo = String.Empty
-        strValue = String.Empty
-        CardstrNo = st.ToString("X")
         ' Length is always 17 at this point, so the buffer is always decoded.
-        If CardNo.Length = 0 Then
+        If readData.Length = 0 Then
             Return ""
         Else
             ' Encoding.Default is the machine's ANSI code page, so text written under one code
             ' page can decode differently under another.
-            strValue = System.Text.Encoding.Default.GetString(CardNo)
-            Return strValue.TrimEnd(ChrW(0)).Trim
+            Return System.Text.Encoding.Default.GetString(readData).TrimEnd(ChrW(0)).Trim
         End If
     End Function
 
@@ -358,7 +351,6 @@ Public Class UnTouchCardType
     '恢复厂值
     Function m1_initPartA() As Boolean
         Dim intBlock As Short
-        Dim writeBlock As Integer
         keyA = {&H0, &H0, &H0, &H0, &H0, &H0}
         keyB = {&H0, &H0, &H0, &H0, &H0, &H0}
         ' Rewrites the trailer of _secNo with the bytes of keyA and keyB and the given access
@@ -367,23 +359,18 @@ Public Class UnTouchCardType
         st = rf_changeb3(_icdev, _secNo, keyA(0), &H0, &H0, &H0, &H4, &H0, keyB(0))
         If st = 0 Then
             Dim tmpCard(16) As Byte
-            writeBlock = 0
             ' Sector s holds blocks 4s to 4s+3, with 4s+3 as its trailer. For sector 11 the data
             ' blocks are 44, 45 and 46, and the trailer is 47.
-            writeBlock = _secNo * 4
-            ' The string round trip only converts the Integer block number to Short.
-            intBlock = CInt(writeBlock.ToString.Trim)
+            intBlock = _secNo * 4
             st = rf_write(_icdev, intBlock, tmpCard(0))
             If st = 0 Then
-                writeBlock = _secNo * 4 + 1
-                intBlock = CInt(writeBlock.ToString.Trim)
+                intBlock = _secNo * 4 + 1
                 ' rf_initval formats the block as a value block holding 0, the form m1_IncVal and
                 ' m1_DecVal work on.
-                st = rf_initval(_icdev, intBlock, CInt(0))
+                st = rf_initval(_icdev, intBlock, 0)
                 If st = 0 Then
-                    writeBlock = _secNo * 4 + 2
-                    intBlock = CInt(writeBlock.ToString.Trim)
-                    st = rf_initval(_icdev, intBlock, CInt(0))
+                    intBlock = _secNo * 4 + 2
+                    st = rf_initval(_icdev, intBlock, 0)
                     Return st = 0
                 Else
                     Return False
@@ -399,7 +386,6 @@ Public Class UnTouchCardType
     '初始化partB
     Function m1_initPartB() As Boolean
         Dim intBlock As Short
-        Dim writeBlock As Integer
         Dim tmpCardD1 As Byte()
         Dim tmpCardD2 As Byte()
         Dim tmpCardD3 As Byte()
@@ -407,10 +393,7 @@ Public Class UnTouchCardType
         keyB = {&H0, &H0, &H0, &H0, &H0, &H0}
         st = rf_changeb3(_icdev, _secNo, keyA(0), &H0, &H0, &H0, &H4, &H0, keyB(0))
         If st = 0 Then
-            writeBlock = 0
-            writeBlock = _secNo * 4
-            intBlock = CInt(writeBlock.ToString.Trim)
-            tmpCardD1 = New Byte(16) {}
+            intBlock = _secNo * 4
             ' ToShortDateString and ToLongTimeString follow the current culture, so the stored
             ' text and its length vary with machine settings.
             tmpCardD1 = System.Text.Encoding.Default.GetBytes(System.DateTime.Now.Date.ToShortDateString.Trim)
@@ -419,16 +402,13 @@ Public Class UnTouchCardType
             If st <> 0 Then
                 Return False
             End If
-            writeBlock = _secNo * 4 + 1
-            intBlock = Short.Parse(writeBlock.ToString.Trim)
-            tmpCardD2 = New Byte(16) {}
+            intBlock = _secNo * 4 + 1
             tmpCardD2 = System.Text.Encoding.Default.GetBytes(System.DateTime.Now.ToLongTimeString.Trim)
             Array.Resize(tmpCardD2, 17)
             st = rf_write(_icdev, intBlock, tmpCardD2(0))
             If st = 0 Then
                 tmpCardD3 = New Byte(16) {}
-                writeBlock = _secNo * 4 + 2
-                intBlock = CInt(writeBlock.ToString.Trim)
+                intBlock = _secNo * 4 + 2
                 st = rf_write(_icdev, intBlock, tmpCardD3(0))
                 Return st = 0
             Else
@@ -474,7 +454,7 @@ Public Class UnTouchCardType
             MsgBox("数据读取失败！", vbOKOnly + vbCritical, "系统提示")
             Return "-1"
         Else
-            dev_beep(10)
+            dev_beep(okBeepTime)
             Return tmpstr.Trim
         End If
     End Function
@@ -499,12 +479,12 @@ Public Class UnTouchCardType
         Lblock = CType(secNo * 4 + 1, Short)
         ' A failed decrement returns without m1_Halt, unlike the key and authentication failures
         ' above.
-        If Not m1_DecVal(Lblock, CType(DecPoint, Integer)) Then
+        If Not m1_DecVal(Lblock, DecPoint) Then
             MsgBox("客户积分写入失败！", vbOKOnly + vbCritical, "系统提示")
             Return False
         End If
 
-        dev_beep("10")
+        dev_beep(okBeepTime)
         Return True
 
     End Function
@@ -512,24 +492,19 @@ Public Class UnTouchCardType
     '恢复厂值
     Function m1_initPart1() As Boolean
         Dim intBlock As Short
-        Dim writeBlock As Integer
 
         keyA = {&H0, &H0, &H0, &H0, &H0, &H0}
         keyB = {&H0, &H0, &H0, &H0, &H0, &H0}
         st = rf_changeb3(_icdev, _secNo, keyA(0), &H0, &H0, &H0, &H4, &H0, keyB(0))
         If st = 0 Then
             Dim tmpCard(16) As Byte
-            writeBlock = 0
-            writeBlock = _secNo * 4
-            intBlock = CInt(writeBlock.ToString.Trim)
+            intBlock = _secNo * 4
             st = rf_write(_icdev, intBlock, tmpCard(0))
             If st = 0 Then
-                writeBlock = _secNo * 4 + 1
-                intBlock = CInt(writeBlock.ToString.Trim)
+                intBlock = _secNo * 4 + 1
                 st = rf_write(_icdev, intBlock, tmpCard(0))
                 If st = 0 Then
-                    writeBlock = _secNo * 4 + 2
-                    intBlock = CInt(writeBlock.ToString.Trim)
+                    intBlock = _secNo * 4 + 2
                     st = rf_write(_icdev, intBlock, tmpCard(0))
                     Return st = 0
                 Else
@@ -546,23 +521,18 @@ Public Class UnTouchCardType
     '恢复厂值
     Function m1_initPart2() As Boolean
         Dim intBlock As Short
-        Dim writeBlock As Integer
         keyA = {&H0, &H0, &H0, &H0, &H0, &H0}
         keyB = {&H0, &H0, &H0, &H0, &H0, &H0}
         st = rf_changeb3(_icdev, _secNo, keyA(0), &H0, &H0, &H0, &H4, &H0, keyB(0))
         If st = 0 Then
             Dim tmpCard(16) As Byte
-            writeBlock = 0
-            writeBlock = _secNo * 4
-            intBlock = CInt(writeBlock.ToString.Trim)
+            intBlock = _secNo * 4
             st = rf_write(_icdev, intBlock, tmpCard(0))
             If st = 0 Then
-                writeBlock = _secNo * 4 + 1
-                intBlock = CInt(writeBlock.ToString.Trim)
-                st = rf_initval(_icdev, intBlock, CInt(0))
+                intBlock = _secNo * 4 + 1
+                st = rf_initval(_icdev, intBlock, 0)
                 If st = 0 Then
-                    writeBlock = _secNo * 4 + 2
-                    intBlock = CInt(writeBlock.ToString.Trim)
+                    intBlock = _secNo * 4 + 2
                     st = rf_write(_icdev, intBlock, tmpCard(0))
                     Return st = 0
                 Else
@@ -579,23 +549,18 @@ Public Class UnTouchCardType
     '恢复厂值
     Function m1_initPart3() As Boolean
         Dim intBlock As Short
-        Dim writeBlock As Integer
         keyA = {&H0, &H0, &H0, &H0, &H0, &H0}
         keyB = {&H0, &H0, &H0, &H0, &H0, &H0}
         st = rf_changeb3(_icdev, _secNo, keyA(0), &H0, &H0, &H0, &H4, &H0, keyB(0))
         If st = 0 Then
-            writeBlock = 0
-            writeBlock = _secNo * 4
-            intBlock = CInt(writeBlock.ToString.Trim)
-            st = rf_initval(_icdev, intBlock, CInt(0))
+            intBlock = _secNo * 4
+            st = rf_initval(_icdev, intBlock, 0)
             If st = 0 Then
-                writeBlock = _secNo * 4 + 1
-                intBlock = CInt(writeBlock.ToString.Trim)
-                st = rf_initval(_icdev, intBlock, CInt(0))
+                intBlock = _secNo * 4 + 1
+                st = rf_initval(_icdev, intBlock, 0)
                 If st = 0 Then
-                    writeBlock = _secNo * 4 + 2
-                    intBlock = CInt(writeBlock.ToString.Trim)
-                    st = rf_initval(_icdev, intBlock, CInt(0))
+                    intBlock = _secNo * 4 + 2
+                    st = rf_initval(_icdev, intBlock, 0)
                     Return st = 0
                 Else
                     Return False
@@ -617,8 +582,6 @@ Public Class UnTouchCardType
         Dim boolThour As Boolean = False
 
         'part1
-        Dim carNo As String = String.Empty
-        tmpCarNo = ""
         tmpCarNo = m1_getCarNo()
         If tmpCarNo = "-1" Then
             Return False
@@ -630,24 +593,24 @@ Public Class UnTouchCardType
         keyMode = 4
         If strFlag Then
             If Not dev_loadkey_Factory() Then
-                dev_beep(30)
+                dev_beep(erroBeepTime)
                 Return False
             End If
         Else
             If Not m1_load_keyA() Then
-                dev_beep(30)
+                dev_beep(erroBeepTime)
                 Return False
             End If
         End If
 
 
         If Not m1_authentic() Then
-            dev_beep(30)
+            dev_beep(erroBeepTime)
             Return False
         End If
 
         If Not m1_initPart1() Then
-            dev_beep(30)
+            dev_beep(erroBeepTime)
             m1_Halt()
             Return False
         End If
@@ -662,24 +625,24 @@ Public Class UnTouchCardType
         secNo = 10
         If strFlag Then
             If Not dev_loadkey_Factory() Then
-                dev_beep(30)
+                dev_beep(erroBeepTime)
                 Return False
             End If
         Else
             If Not m1_load_keyA() Then
-                dev_beep(30)
+                dev_beep(erroBeepTime)
                 Return False
             End If
         End If
 
 
         If Not m1_authentic() Then
-            dev_beep(30)
+            dev_beep(erroBeepTime)
             Return False
         End If
 
         If Not m1_initPart1() Then
-            dev_beep(30)
+            dev_beep(erroBeepTime)
             m1_Halt()
             Return False
         End If
@@ -694,24 +657,24 @@ Public Class UnTouchCardType
         secNo = 11
         If strFlag Then
             If Not dev_loadkey_Factory() Then
-                dev_beep(30)
+                dev_beep(erroBeepTime)
                 Return False
             End If
         Else
             If Not m1_load_keyA() Then
-                dev_beep(30)
+                dev_beep(erroBeepTime)
                 Return False
             End If
         End If
 
 
         If Not m1_authentic() Then
-            dev_beep(30)
+            dev_beep(erroBeepTime)
             Return False
         End If
 
         If Not m1_initPart2() Then
-            dev_beep(30)
+            dev_beep(erroBeepTime)
             m1_Halt()
             Return False
         End If
@@ -727,24 +690,24 @@ Public Class UnTouchCardType
         secNo = 12
         If strFlag Then
             If Not dev_loadkey_Factory() Then
-                dev_beep(30)
+                dev_beep(erroBeepTime)
                 Return False
             End If
         Else
             If Not m1_load_keyA() Then
-                dev_beep(30)
+                dev_beep(erroBeepTime)
                 Return False
             End If
         End If
 
 
         If Not m1_authentic() Then
-            dev_beep(30)
+            dev_beep(erroBeepTime)
             Return False
         End If
 
         If Not m1_initPart3() Then
-            dev_beep(30)
+            dev_beep(erroBeepTime)
             m1_Halt()
             Return False
         End If
@@ -763,7 +726,6 @@ Public Class UnTouchCardType
     '电子钱包置初始化
     Function rf_WriteText(ByVal IntBlock As Short, ByVal strValue As String) As Boolean
         Dim tmpCarNo As String = ""
-        Dim blockNo As Short = 0
 
         'part1
         tmpCarNo = m1_getCarNo()
@@ -793,10 +755,9 @@ Public Class UnTouchCardType
             Return False
         End If
 
-        blockNo = IntBlock
         ' strValue.Trim throws when strValue is Nothing; leading and trailing spaces are dropped
         ' before the write.
-        If Not m1_writeText(blockNo, strValue.Trim) Then
+        If Not m1_writeText(IntBlock, strValue.Trim) Then
             Return False
         End If
 
