@@ -138,7 +138,7 @@ Public Class TouchCardType
             RDicdev = -1
             Return True
         Else
-            rd = rd_beep((erroBeepTime))
+            rd = rd_beep(erroBeepTime)
             Return False
         End If
     End Function
@@ -217,7 +217,6 @@ Public Class TouchCardType
         Dim d As String
         Dim i As Integer = 27
         Dim strFlg As String = "2"
-        Dim strVb As String = String.Empty
         Dim strBlock As String
         Dim j As Integer
         rd = csc_4428(RDicdev, 2, strPass)
