@@ -83,31 +83,30 @@ namespace SIPS
         {
             this.dgRkdj.DataSource = null;
             this.dgvrkmx.DataSource = null;
-            string filter1 = " and a.finished_date>='" + this.dtpRkrqB.Text.Trim() + "' ";
             // The end date is moved one day forward and compared with "<", so the whole end day is
             // included whatever its time of day. An end day of the 5th becomes "finished_date <
             // the 6th".
-            string filter2 = filter1 + " and a.finished_date<'" + Convert.ToDateTime(this.dtpRkrqE.Value.AddDays(1.0)).ToString("yyyy-MM-dd").Trim() + "' ";
+            string headerFilter = " and a.finished_date>='" + this.dtpRkrqB.Text.Trim() + "' " + " and a.finished_date<'" + this.dtpRkrqE.Value.AddDays(1).ToString("yyyy-MM-dd").Trim() + "' ";
             // The line query takes the date range and receipt number but never the e-invoice
             // filter. Lines are matched to a header afterwards through the frkdjh row filter, so
             // lines of receipts the header query left out are loaded but never shown.
-            string filter3 = "  and a.finished_date>='" + this.dtpRkrqB.Text.Trim() + "' " + " and a.finished_date<'" + Convert.ToDateTime(this.dtpRkrqE.Value.AddDays(1.0)).ToString("yyyy-MM-dd").Trim() + "' ";
+            string lineFilter = "  and a.finished_date>='" + this.dtpRkrqB.Text.Trim() + "' " + " and a.finished_date<'" + this.dtpRkrqE.Value.AddDays(1).ToString("yyyy-MM-dd").Trim() + "' ";
             if (this.txtRkdh.Text.Trim() != "")
             {
-                filter2 = filter2 + "  and a.stock_in_no like '%" + this.txtRkdh.Text.Trim().Replace("'", "''") + "%' ";
-                filter3 = filter3 + " and a.stock_in_no like '%" + this.txtRkdh.Text.Trim().Replace("'", "''") + "%' ";
+                headerFilter = headerFilter + "  and a.stock_in_no like '%" + this.txtRkdh.Text.Trim().Replace("'", "''") + "%' ";
+                lineFilter = lineFilter + " and a.stock_in_no like '%" + this.txtRkdh.Text.Trim().Replace("'", "''") + "%' ";
             }
             if (this.txtDzfph.Text.Trim() != "")
-                filter2 = filter2 + "  and b.BILL_NO like '%" + this.txtDzfph.Text.Trim().Replace("'", "''") + "%' ";
-            this.dsRkd = PublicClass_VALSANEX.GetRKD_VALSANEX(filter2);
+                headerFilter = headerFilter + "  and b.BILL_NO like '%" + this.txtDzfph.Text.Trim().Replace("'", "''") + "%' ";
+            this.dsRkd = PublicClass_VALSANEX.GetRKD_VALSANEX(headerFilter);
             // Receipt numbers already copied locally are kept in frkdjh_dms. Any header whose
             // frkdjh appears there is marked "T" so it can be hidden or highlighted.
-            DataSet dataSet = DbHelperSQL.Query("select distinct frkdjh_dms from tb_rkdjh_valsanex with(nolock) ", 0);
+            DataSet dsCopied = DbHelperSQL.Query("select distinct frkdjh_dms from tb_rkdjh_valsanex with(nolock) ", 0);
             // The flag column has to be made writable before the loop can set it to "T".
             this.dsRkd.Tables[0].Columns["fexistflag"].ReadOnly = false;
             for (int index = 0; index < this.dsRkd.Tables[0].Rows.Count; ++index)
             {
-                if (dataSet.Tables[0].Select("frkdjh_dms='" + this.dsRkd.Tables[0].Rows[index]["frkdjh"].ToString().Trim() + "' ").Length > 0)
+                if (dsCopied.Tables[0].Select("frkdjh_dms='" + this.dsRkd.Tables[0].Rows[index]["frkdjh"].ToString().Trim() + "' ").Length > 0)
                     this.dsRkd.Tables[0].Rows[index]["fexistflag"] = "T";
             }
             // Unless the checkbox is ticked, only headers not yet copied ("F") stay visible. The
@@ -118,24 +117,24 @@ namespace SIPS
                 this.dsRkd.Tables[0].DefaultView.RowFilter = " 1=1 ";
             if (this.dsRkd.Tables[0].DefaultView.Count == 0)
             {
-                int num = (int)MessageBox.Show("没有发现记录!", "系统提示", MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
+                MessageBox.Show("没有发现记录!", "系统提示", MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
             }
             else
             {
-                this.dsRkmx = PublicClass_VALSANEX.GetRKD_MX_VALSANEX(filter3);
+                this.dsRkmx = PublicClass_VALSANEX.GetRKD_MX_VALSANEX(lineFilter);
                 if (this.dsRkmx.Tables[0].Rows.Count == 0)
                 {
-                    int num = (int)MessageBox.Show("没有发现记录!", "系统提示", MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
+                    MessageBox.Show("没有发现记录!", "系统提示", MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
                 }
                 else
                 {
-                    this.dgRkdj.DataSource = (object)this.dsRkd.Tables[0];
+                    this.dgRkdj.DataSource = this.dsRkd.Tables[0];
                     if (this.dgRkdj.Rows.Count > 0)
                     {
                         // The lines grid starts out showing only the lines of the first visible
                         // header.
                         this.dsRkmx.Tables[0].DefaultView.RowFilter = " frkdjh='" + this.dgRkdj.Rows[0].Cells["colrkdh"].Value.ToString().Trim() + "' ";
-                        this.dgvrkmx.DataSource = (object)this.dsRkmx.Tables[0];
+                        this.dgvrkmx.DataSource = this.dsRkmx.Tables[0];
                     }
                     this.Refresh();
                 }
@@ -146,8 +145,8 @@ namespace SIPS
         {
             this.toolStrip1.Focus();
             frmRegisterDB2 frmRegisterDb2 = new frmRegisterDB2();
-            int num = (int)frmRegisterDb2.ShowDialog();
-            ((Form)frmRegisterDb2).Dispose();
+            frmRegisterDb2.ShowDialog();
+            frmRegisterDb2.Dispose();
             try
             {
                 // The connection is tested right after the registration dialog closes. If it
@@ -167,8 +166,8 @@ namespace SIPS
         {
             this.toolStrip1.Focus();
             frmSetCk frmSetCk = new frmSetCk();
-            int num = (int)frmSetCk.ShowDialog();
-            ((Form)frmSetCk).Dispose();
+            frmSetCk.ShowDialog();
+            frmSetCk.Dispose();
         }
 
         private void btnSync_Click(object sender, EventArgs e)
@@ -176,34 +175,34 @@ namespace SIPS
             this.toolStrip1.Focus();
             if (this.dgRkdj.Rows.Count == 0)
             {
-                int num1 = (int)MessageBox.Show("没有选中入库单!", "系统提示", MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
+                MessageBox.Show("没有选中入库单!", "系统提示", MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
             }
             else
             {
-                string str1 = this.dgRkdj.CurrentRow.Cells["colrkdh"].Value.ToString().Trim();
+                string rkdh = this.dgRkdj.CurrentRow.Cells["colrkdh"].Value.ToString().Trim();
                 // The lines grid follows the current receipt, however the row was reached.
-                this.dsRkmx.Tables[0].DefaultView.RowFilter = " frkdjh='" + str1 + "' ";
+                this.dsRkmx.Tables[0].DefaultView.RowFilter = " frkdjh='" + rkdh + "' ";
                 // A receipt whose number is already in tb_rkdjh_valsanex is refused, and the message
                 // names the local receipt number it was copied to.
-                DataSet dataSet = DbHelperSQL.Query("select frkdjh,frkdjh_dms from tb_rkdjh_valsanex with(nolock) where frkdjh_dms='" + str1.Replace("'", "''") + "' ", 0);
-                if (dataSet.Tables[0].Rows.Count > 0)
+                DataSet dsCopied = DbHelperSQL.Query("select frkdjh,frkdjh_dms from tb_rkdjh_valsanex with(nolock) where frkdjh_dms='" + rkdh.Replace("'", "''") + "' ", 0);
+                if (dsCopied.Tables[0].Rows.Count > 0)
                 {
-                    int num2 = (int)MessageBox.Show("该入库单已经入库,对应入库单号【" + dataSet.Tables[0].Rows[0]["frkdjh"].ToString().Trim() + "】!", "系统提示", MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
+                    MessageBox.Show("该入库单已经入库,对应入库单号【" + dsCopied.Tables[0].Rows[0]["frkdjh"].ToString().Trim() + "】!", "系统提示", MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
                 }
                 else
                 {
                     // Every non-blank bin on the chosen receipt must match a fckdm_new row in the
                     // warehouse map. The first bin without a match stops the copy before anything
                     // is written. Blank bins pass this check.
-                    foreach (DataRow dataRow in this.dsRkmx.Tables[0].Select(" frkdjh='" + str1 + "' "))
+                    foreach (DataRow dataRow in this.dsRkmx.Tables[0].Select(" frkdjh='" + rkdh + "' "))
                     {
                         if (dataRow["fcw"].ToString().Trim() != "" && this.dtCk.Select("fckdm_new='" + dataRow["fcw"].ToString().Trim() + "'").Length == 0)
                         {
-                            int num2 = (int)MessageBox.Show("配件明细中仓位【" + dataRow["fcw"].ToString().Trim() + "】未设置对应仓库关系,请设置!", "提示提示", MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
+                            MessageBox.Show("配件明细中仓位【" + dataRow["fcw"].ToString().Trim() + "】未设置对应仓库关系,请设置!", "提示提示", MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
                             return;
                         }
                     }
-                    int num3 = 0;
+                    int newPartCount = 0;
                     try
                     {
                         // The part inserts and the staging insert run inside one transaction on
@@ -216,25 +215,25 @@ namespace SIPS
                         {
                             string Fckdm = string.Empty;
                             string Fpjdm = ((this.dgvrkmx.Rows[index].Cells["colPjdm1"] == null ? "" : this.dgvrkmx.Rows[index].Cells["colPjdm1"].Value.ToString().TrimEnd()) ?? string.Empty).Replace("'", "");
-                            string str2 = this.dgvrkmx.Rows[index].Cells["colCw1"] == null ? "" : this.dgvrkmx.Rows[index].Cells["colCw1"].Value.ToString().Trim().Replace("'", "");
+                            string cw = this.dgvrkmx.Rows[index].Cells["colCw1"] == null ? "" : this.dgvrkmx.Rows[index].Cells["colCw1"].Value.ToString().Trim().Replace("'", "");
                             // Lines with a blank bin, or a bin missing from the map, never create
                             // a part.
-                            if (!(str2.Trim() == ""))
+                            if (cw.Trim() != "")
                             {
-                                DataRow[] dataRowArray = this.dtCk.Select("fckdm_new='" + str2 + "'");
-                                if (dataRowArray != null && dataRowArray.Length > 0)
+                                DataRow[] ckRows = this.dtCk.Select("fckdm_new='" + cw + "'");
+                                if (ckRows != null && ckRows.Length > 0)
                                 {
-                                    Fckdm = dataRowArray[0]["fckdm"].ToString().Trim();
+                                    Fckdm = ckRows[0]["fckdm"].ToString().Trim();
                                     // A part is created only when both the mapped warehouse code
                                     // and the part code are non-blank and tb_sypj has no row for
                                     // that warehouse and part code.
-                                    if (Fckdm.ToString().Trim() != "" && Fpjdm.ToString().Trim() != "" && DbHelperSQL.Query("select fckdm from tb_sypj with(nolock) where fckdm='" + Fckdm.Replace("'", "") + "' and fpjdm='" + Fpjdm.Replace("'", "") + "'", 0).Tables[0].Rows.Count <= 0)
+                                    if (Fckdm.Trim() != "" && Fpjdm.Trim() != "" && DbHelperSQL.Query("select fckdm from tb_sypj with(nolock) where fckdm='" + Fckdm.Replace("'", "") + "' and fpjdm='" + Fpjdm.Replace("'", "") + "'", 0).Tables[0].Rows.Count <= 0)
                                     {
-                                        ++num3;
+                                        ++newPartCount;
                                         string pjmc = this.dgvrkmx.Rows[index].Cells["colPjmc1"].Value.ToString().Trim().Replace("^", "");
                                         // "^" is removed first, then the name is cut to 20
                                         // characters. A 25-character name keeps its first 20.
-                                        string str3 = (pjmc.Length > 20 ? pjmc.Substring(0, 20) : pjmc).Replace("'", "");
+                                        string cutPjmc = (pjmc.Length > 20 ? pjmc.Substring(0, 20) : pjmc).Replace("'", "");
                                         StringBuilder stringBuilder = new StringBuilder();
                                         stringBuilder.Append("insert into tb_sypj(");
                                         stringBuilder.Append("fckdm,fpjdm,fpydm,fpjmc,fjldw,fjdrq,fcw,fgj)");
@@ -243,8 +242,8 @@ namespace SIPS
                                         stringBuilder.Append("'" + Fpjdm.Replace("'", "") + "',");
                                         // The spelling column is built from the cut name, so it
                                         // matches the name that is stored.
-                                        stringBuilder.Append("'" + StringHelper.fun_getPY(str3).Replace("'", "") + "',");
-                                        stringBuilder.Append("'" + str3 + "',");
+                                        stringBuilder.Append("'" + StringHelper.fun_getPY(cutPjmc).Replace("'", "") + "',");
+                                        stringBuilder.Append("'" + cutPjmc + "',");
                                         stringBuilder.Append("'" + ((this.dgvrkmx.Rows[index].Cells["colJldw1"] == null ? "" : this.dgvrkmx.Rows[index].Cells["colJldw1"].Value.ToString().Trim()) ?? string.Empty).Replace("'", "") + "',");
                                         stringBuilder.Append("GetDate(),");
                                         stringBuilder.Append("'" + ((this.dgvrkmx.Rows[index].Cells["colKw"] == null ? "" : this.dgvrkmx.Rows[index].Cells["colKw"].Value.ToString().Trim()) ?? string.Empty).Replace("'", "") + "',");
@@ -258,30 +257,30 @@ namespace SIPS
                         }
                         // The count covers parts whose inserts have already been sent in this
                         // transaction. Answering No returns before the staging table is touched.
-                        if (num3 > 0 && MessageBox.Show("配件明细中有【" + num3.ToString() + "】个配件不存在,是否自动新建!", "系统提示", MessageBoxButtons.YesNo, MessageBoxIcon.Question) == DialogResult.No)
+                        if (newPartCount > 0 && MessageBox.Show("配件明细中有【" + newPartCount.ToString() + "】个配件不存在,是否自动新建!", "系统提示", MessageBoxButtons.YesNo, MessageBoxIcon.Question) == DialogResult.No)
                             return;
                         // The staging table is emptied first, so afterwards it holds only this
                         // receipt's lines. All the statements go to the server as one batch.
-                        string SQLString = "" + "truncate table Tb_Rkmx_valsanex \r\n";
+                        string strSql = "truncate table Tb_Rkmx_valsanex \r\n";
                         for (int index = 0; index < this.dgvrkmx.Rows.Count; ++index)
                         {
                             string pjmc = this.dgvrkmx.Rows[index].Cells["colPjmc1"].Value.ToString().Trim().Replace("^", "");
-                            string str2 = pjmc.Length > 20 ? pjmc.Substring(0, 20) : pjmc;
+                            string cutPjmc = pjmc.Length > 20 ? pjmc.Substring(0, 20) : pjmc;
                             // Quotes are doubled in the receipt number but removed from the other
                             // text fields. Numbers go through SqlNumber so the decimal separator
                             // is always ".".
-                            SQLString = SQLString + "insert into Tb_Rkmx_valsanex(frkdjh,fckdm,fcw,fpjdm,fpjmc,fjldw,frksl,fgj,fgjje,fdj,fje)values('" + this.dgvrkmx.Rows[index].Cells["colrkdh1"].Value.ToString().Trim().Replace("'", "''") + "','" + this.dgvrkmx.Rows[index].Cells["colCkdm1"].Value.ToString().Trim().Replace("'", "") + "','" + this.dgvrkmx.Rows[index].Cells["colCw1"].Value.ToString().Trim().Replace("'", "") + "','" + this.dgvrkmx.Rows[index].Cells["colPjdm1"].Value.ToString().Replace("'", "") + "','" + str2.Replace("'", "") + "','" + this.dgvrkmx.Rows[index].Cells["colJldw1"].Value.ToString().Trim().Replace("'", "") + "'," + SqlNumber(this.dgvrkmx.Rows[index].Cells["colrksl1"].Value) + "," + SqlNumber(this.dgvrkmx.Rows[index].Cells["colrkdj1"].Value) + "," + SqlNumber(this.dgvrkmx.Rows[index].Cells["colrkje1"].Value) + "," + SqlNumber(this.dgvrkmx.Rows[index].Cells["colrkdj_hs1"].Value) + "," + SqlNumber(this.dgvrkmx.Rows[index].Cells["colrkje_hs1"].Value) + ") \r\n";
+                            strSql = strSql + "insert into Tb_Rkmx_valsanex(frkdjh,fckdm,fcw,fpjdm,fpjmc,fjldw,frksl,fgj,fgjje,fdj,fje)values('" + this.dgvrkmx.Rows[index].Cells["colrkdh1"].Value.ToString().Trim().Replace("'", "''") + "','" + this.dgvrkmx.Rows[index].Cells["colCkdm1"].Value.ToString().Trim().Replace("'", "") + "','" + this.dgvrkmx.Rows[index].Cells["colCw1"].Value.ToString().Trim().Replace("'", "") + "','" + this.dgvrkmx.Rows[index].Cells["colPjdm1"].Value.ToString().Replace("'", "") + "','" + cutPjmc.Replace("'", "") + "','" + this.dgvrkmx.Rows[index].Cells["colJldw1"].Value.ToString().Trim().Replace("'", "") + "'," + SqlNumber(this.dgvrkmx.Rows[index].Cells["colrksl1"].Value) + "," + SqlNumber(this.dgvrkmx.Rows[index].Cells["colrkdj1"].Value) + "," + SqlNumber(this.dgvrkmx.Rows[index].Cells["colrkje1"].Value) + "," + SqlNumber(this.dgvrkmx.Rows[index].Cells["colrkdj_hs1"].Value) + "," + SqlNumber(this.dgvrkmx.Rows[index].Cells["colrkje_hs1"].Value) + ") \r\n";
                         }
-                        DbHelperSQL.subExcuteSQL(SQLString);
+                        DbHelperSQL.subExcuteSQL(strSql);
                         DbHelperSQL.subEndTransaction();
-                        int num4 = (int)MessageBox.Show("调取维修系统入库单成功!", "系统提示", MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
+                        MessageBox.Show("调取维修系统入库单成功!", "系统提示", MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
                         // The window closes only on success. On failure it stays open with the
                         // same selection.
                         this.Close();
                     }
                     catch (Exception)
                     {
-                        int num2 = (int)MessageBox.Show("调取维修系统入库单失败!", "系统提示", MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
+                        MessageBox.Show("调取维修系统入库单失败!", "系统提示", MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
                     }
                     finally
                     {
@@ -309,14 +308,14 @@ namespace SIPS
             if (this.dgRkdj.Rows.Count == 0 || e.RowIndex < 0)
                 return;
             this.dsRkmx.Tables[0].DefaultView.RowFilter = " frkdjh='" + this.dgRkdj.CurrentRow.Cells["colrkdh"].Value.ToString().Trim() + "' ";
-            this.dgvrkmx.DataSource = (object)this.dsRkmx.Tables[0];
+            this.dgvrkmx.DataSource = this.dsRkmx.Tables[0];
         }
 
         private void dgRkdj_RowPrePaint(object sender, DataGridViewRowPrePaintEventArgs e)
         {
             // The hidden colyzr column carries fexistflag. Rows already copied ("T") are painted
             // light yellow.
-            if (!(this.dgRkdj.Rows[e.RowIndex].Cells["colyzr"].Value.ToString().Trim() == "T"))
+            if (this.dgRkdj.Rows[e.RowIndex].Cells["colyzr"].Value.ToString().Trim() != "T")
                 return;
             this.dgRkdj.Rows[e.RowIndex].DefaultCellStyle.BackColor = Color.FromArgb(byte.MaxValue, byte.MaxValue, 192);
         }
@@ -613,16 +612,16 @@ namespace SIPS
             dgRkdj.RowsAdded += new DataGridViewRowsAddedEventHandler(dgRkdj_RowsAdded);
             dgRkdj.CellClick += new DataGridViewCellEventHandler(dgRkdj_CellClick);
             this.gbQuery.Anchor = AnchorStyles.Top | AnchorStyles.Left | AnchorStyles.Right;
-            this.gbQuery.Controls.Add((Control)this.chkYzr);
-            this.gbQuery.Controls.Add((Control)this.txtDzfph);
-            this.gbQuery.Controls.Add((Control)this.label6);
-            this.gbQuery.Controls.Add((Control)this.label2);
-            this.gbQuery.Controls.Add((Control)this.dtpRkrqE);
-            this.gbQuery.Controls.Add((Control)this.dtpRkrqB);
-            this.gbQuery.Controls.Add((Control)this.txtRkdh);
-            this.gbQuery.Controls.Add((Control)this.label3);
-            this.gbQuery.Controls.Add((Control)this.btnQuery);
-            this.gbQuery.Controls.Add((Control)this.label1);
+            this.gbQuery.Controls.Add(this.chkYzr);
+            this.gbQuery.Controls.Add(this.txtDzfph);
+            this.gbQuery.Controls.Add(this.label6);
+            this.gbQuery.Controls.Add(this.label2);
+            this.gbQuery.Controls.Add(this.dtpRkrqE);
+            this.gbQuery.Controls.Add(this.dtpRkrqB);
+            this.gbQuery.Controls.Add(this.txtRkdh);
+            this.gbQuery.Controls.Add(this.label3);
+            this.gbQuery.Controls.Add(this.btnQuery);
+            this.gbQuery.Controls.Add(this.label1);
             this.gbQuery.Location = new Point(4, 36);
             this.gbQuery.Name = "gbQuery";
             this.gbQuery.Size = new Size(838, 48);
@@ -738,12 +737,12 @@ namespace SIPS
             this.AutoScaleDimensions = new SizeF(6f, 12f);
             this.AutoScaleMode = AutoScaleMode.Font;
             this.ClientSize = new Size(849, 475);
-            this.Controls.Add((Control)this.label4);
-            this.Controls.Add((Control)this.label5);
-            this.Controls.Add((Control)this.gbQuery);
-            this.Controls.Add((Control)this.dgRkdj);
-            this.Controls.Add((Control)this.dgvrkmx);
-            this.Controls.Add((Control)this.toolStrip1);
+            this.Controls.Add(this.label4);
+            this.Controls.Add(this.label5);
+            this.Controls.Add(this.gbQuery);
+            this.Controls.Add(this.dgRkdj);
+            this.Controls.Add(this.dgvrkmx);
+            this.Controls.Add(this.toolStrip1);
             this.FormBorderStyle = FormBorderStyle.FixedSingle;
             this.Icon = (Icon)resources.GetObject("$this.Icon");
             this.KeyPreview = true;
