@@ -37,21 +37,21 @@ namespace SIPS
         {
             try
             {
-                string strSql = GetConnectionString();
+                string connectString = GetConnectionString();
                 SqlConnection sqlConn = new SqlConnection();
 
                 // The connection was just created, so it is never open at this point.
                 if (sqlConn.State == ConnectionState.Open)
                     sqlConn.Close();
 
-                sqlConn.ConnectionString = strSql.ToString().Trim();
+                sqlConn.ConnectionString = connectString.ToString().Trim();
                 // The connection is opened and closed only to test the settings.
                 sqlConn.Open();
                 sqlConn.Close();
 
                 // The shared connection string is replaced only after the test open succeeds. A
                 // failed test leaves the previous setting in place.
-                DBUtility.DbHelperSQL.connectionString = strSql.ToString().Trim();
+                DBUtility.DbHelperSQL.connectionString = connectString.ToString().Trim();
             }
             catch (Exception ex)
             {
@@ -68,15 +68,15 @@ namespace SIPS
         {
             // Builds a SQL Server login string from the static fields, with a 30-second connect
             // timeout. The builder quotes values that hold ";" or "=".
-            SqlConnectionStringBuilder strSql = new SqlConnectionStringBuilder();
-            strSql.PersistSecurityInfo = false;
-            strSql.UserID = strServerUserID;
-            strSql.Password = strServerPWD;
-            strSql.InitialCatalog = strServerDataBase;
-            strSql.DataSource = strServerIP;
-            strSql.ConnectTimeout = 30;
+            SqlConnectionStringBuilder builder = new SqlConnectionStringBuilder();
+            builder.PersistSecurityInfo = false;
+            builder.UserID = strServerUserID;
+            builder.Password = strServerPWD;
+            builder.InitialCatalog = strServerDataBase;
+            builder.DataSource = strServerIP;
+            builder.ConnectTimeout = 30;
 
-            return strSql.ToString().Trim();
+            return builder.ToString().Trim();
         }
 
         /// <summary>

@@ -603,8 +603,8 @@ namespace SIPS
                         strSql += "'" + StringHelper.ChkSQL(dgvTb.Rows[i].Cells["colNewPjmc"].Value.ToString().Trim()) + "',";
                         strSql += "'" + StringHelper.ChkSQL(dgvTb.Rows[i].Cells["colPydm"].Value.ToString().Trim()) + "','";
                         strSql += StringHelper.ChkSQL(dgvTb.Rows[i].Cells["colNewPydm"].Value.ToString().Trim()) + "',";
-                        strSql += "" + strDqXsj + ",";
-                        strSql += "" + strNewXsj + ",";
+                        strSql += strDqXsj + ",";
+                        strSql += strNewXsj + ",";
                         strSql += "getdate(),'" + StringHelper.ChkSQL(strCzr) + "') \r\n";
 
                         if (DbHelperSQL.ExcuteSQL(strSql.ToString()) == -1)

@@ -161,11 +161,9 @@ namespace SIPS
 			}
 			if (dtpTimeEnd.Checked)
 			{
-				DateTime dateTime = dtpTimeEnd.Value;
 				// The end bound is exclusive and one day later, so the whole end day is included.
 				// An end day of the 5th becomes "< the 6th".
-				dateTime = dateTime.AddDays(1.0);
-				strEnd = dateTime.ToString("yyyy-MM-dd");
+				strEnd = dtpTimeEnd.Value.AddDays(1).ToString("yyyy-MM-dd");
 				strWhere = strWhere + " and a.RO_CREATE_DATE<'" + strEnd + "' ";
 			}
 			strSxr = txtSxr.Text.Trim();
@@ -230,7 +228,6 @@ namespace SIPS
 			{
 				// With full-row selection and MultiSelect off, there is at most one selected row.
 				PWTSH = grd_lookwts.SelectedRows[0].Cells["col_wtsh"].Value.ToString().Trim();
-				dtWts_Sel = dtWts.Copy();
 				dtWts_Sel = dtWts.Copy();
 				// Copy then Clear keeps the column schema, so the chosen row can be added as a
 				// one-row table.

@@ -766,15 +766,13 @@ namespace SIPS
 
         private void btnsel_Click(object sender, System.EventArgs e)
         {
-            string st = "";
             // Clearing also empties txtWtsh, so the picker opens with an empty order number.
             clear();
 
             frmValsanexWts fmWts = new frmValsanexWts("LSV", txtWtsh.Text);
             fmWts.PWTSH = "";
             fmWts.ShowDialog();
-            st = fmWts.PWTSH;
-            txtWtsh.Text = st.Trim();
+            txtWtsh.Text = fmWts.PWTSH.Trim();
             if (txtWtsh.Text.Trim() == "")
             {
                 txtWtsh.Focus();
